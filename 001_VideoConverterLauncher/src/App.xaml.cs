@@ -1,0 +1,8 @@
+using System.Windows;
+
+namespace VideoConverterLauncher
+{
+    public partial class App : Application
+    {
+    }
+}

@@ -1,0 +1,12 @@
+/*
+ * GIF output quality choices: default, clarity first or size first.
+ */
+namespace VideoConverter.Enums
+{
+    public enum GifConvertQualityType
+    {
+        DefaultQuality,
+        ClarityFirst,
+        SizeFirst
+    }
+}

@@ -1,0 +1,17 @@
+using System.CodeDom.Compiler;
+using System.Configuration;
+
+namespace VideoConverter.Properties
+{
+    [ GeneratedCodeAttribute("Microsoft.VisualStudio.Editors.SettingsDesigner.SettingsSingleFileGenerator", "17.14.0.0") ]
+    internal sealed class Settings : ApplicationSettingsBase {
+        
+        private static Settings defaultInstance = ((Settings)(Synchronized(new Settings())));
+        
+        public static Settings Default {
+            get {
+                return defaultInstance;
+            }
+        }
+    }
+}
