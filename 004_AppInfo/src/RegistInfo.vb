@@ -13,12 +13,12 @@ Public Class RegistInfo
             regionCode = r.GetRegVal(ReleaseInfo.KeyPath, ReleaseInfo.KeyName_License, String.Empty)
         End If
 
-        Dim regInfo As AppInfoStruct.RegistrationInfo = New AppInfoStruct.RegistrationInfo()
+        Dim regInfo As ProjectInfoStruct.RegistrationInfo = New ProjectInfoStruct.RegistrationInfo()
         regInfo.companyName = ReleaseInfo.AsemSoft
         regInfo.productName = ReleaseInfo.wEbCAmFORwiN
         regInfo.userName = regionName
         regInfo.md5LicenseCode = regionCode
-        Dim result As Integer = AppInfoStruct.checkRegCode(regInfo)
+        Dim result As Integer = ProjectInfoStruct.checkRegCode(regInfo.userName, regInfo.md5LicenseCode)
 
         If result = 10053 Then
             SysSetInfo.SysUserSetInfo.IsRegist = -1
