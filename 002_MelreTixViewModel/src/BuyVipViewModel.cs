@@ -10,11 +10,10 @@
 using GalaSoft.MvvmLight.Command;
 using MelreTix.EntityClass.Models;
 using MelreTix.EntityClass.Tool;
-using Netpower.AppBase;
-using Netpower.AppBase.Pay;
-using Netpower.AppBase.UpgradeHelper;
-using Netpower.Models.App;
-using Netpower.UI.Mvvm;
+using Torlavex.AppBase;
+using Torlavex.AppBase.Pay;
+using Torlavex.Models.App;
+using Torlavex.UI.Mvvm;
 using System;
 using System.Collections.ObjectModel;
 using System.Linq;
@@ -22,10 +21,6 @@ using System.Threading.Tasks;
 using System.Windows;
 using System.Windows.Input;
 using System.Windows.Threading;
-using VideoConverter.Models;
-using VideoConverter.Models.Config;
-using VideoConverter.Models.Util;
-using VideoConverter.Properties;
 using VideoConverterConfig;
 
 namespace MelreTix.ViewModel
@@ -190,12 +185,12 @@ namespace MelreTix.ViewModel
         /// Filled in LoadAsync from the pay type whose PayType is Wechat, and stays null if none is
         /// returned.
         /// </summary>
-        Netpower.AppBase.PayTypeInfo paytypewx;
+        Torlavex.AppBase.PayTypeInfo paytypewx;
 
         /// <summary>
         /// 微信支付方式
         /// </summary>
-        public Netpower.AppBase.PayTypeInfo PayTypeWx
+        public Torlavex.AppBase.PayTypeInfo PayTypeWx
         {
             get => paytypewx;
             set
@@ -209,12 +204,12 @@ namespace MelreTix.ViewModel
         /// Filled in LoadAsync from the pay type whose PayType is Ali, and stays null if none is
         /// returned.
         /// </summary>
-        Netpower.AppBase.PayTypeInfo paytypeali;
+        Torlavex.AppBase.PayTypeInfo paytypeali;
 
         /// <summary>
         /// 支付宝支付方式
         /// </summary>
-        public Netpower.AppBase.PayTypeInfo PayTypeAli
+        public Torlavex.AppBase.PayTypeInfo PayTypeAli
         {
             get => paytypeali;
             set

@@ -5,17 +5,12 @@
  */
 using GalaSoft.MvvmLight.Command;
 using MelreTix.View;
-using Netpower.AppBase;
-using Netpower.AppBase.UpgradeHelper;
-using Netpower.UI;
+using Torlavex.AppBase;
+using Torlavex.UI;
 using System;
 using System.Windows;
 using GalaSoft.MvvmLight;
-using GraphicsCardDriverAssistant.Pay.Util;
 using HandyControl.Tools.Extension;
-using VideoConverter.Models;
-using VideoConverter.Models.Config;
-using VideoConverter.Models.Util;
 using VideoConverterConfig;
 
 namespace MelreTix.ViewModel

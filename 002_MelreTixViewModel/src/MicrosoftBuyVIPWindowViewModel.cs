@@ -5,18 +5,16 @@
  * for the selected plan and closes this window when that call returns true. The QR code and
  * window-payment overrides apply the same login and pay-mode checks as the main purchase screen.
  */
-using Netpower.AppBase;
-using Netpower.AppBase.Pay;
-using Netpower.AppBase.UpgradeHelper;
-using Netpower.Models.App;
-using Netpower.UI.Utility;
+using Torlavex.AppBase;
+using Torlavex.AppBase.Pay;
+using Torlavex.Models.App;
+using Torlavex.UI.Utility;
 using System;
 using System.Linq;
 using System.Threading.Tasks;
 using System.Windows.Input;
 using VideoConverter.Language;
 using VideoConverter.Models;
-using VideoConverter.Models.Config;
 using VideoConverterConfig;
 
 namespace MelreTix.ViewModel

@@ -7,7 +7,6 @@
 using GalaSoft.MvvmLight;
 using System;
 using System.Windows.Threading;
-using VideoConverter.Models.Config;
 
 namespace MelreTix.ViewModel
 {

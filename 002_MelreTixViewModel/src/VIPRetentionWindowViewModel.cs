@@ -7,19 +7,16 @@
  * screen has not loaded plans first, both values are 0 and the displayed saving becomes the
  * negated retention price.
  */
-using Netpower.AppBase;
-using Netpower.AppBase.Pay;
-using Netpower.AppBase.UpgradeHelper;
-using Netpower.Models.App;
-using Netpower.UI.Mvvm;
-using Netpower.UI.Utility;
+using Torlavex.AppBase;
+using Torlavex.AppBase.Pay;
+using Torlavex.Models.App;
+using Torlavex.UI.Mvvm;
+using Torlavex.UI.Utility;
 using System;
 using System.Linq;
 using System.Threading.Tasks;
 using System.Windows.Input;
 using System.Windows.Threading;
-using VideoConverter.Models;
-using VideoConverter.Models.Config;
 using VideoConverterConfig;
 
 namespace MelreTix.ViewModel
@@ -194,12 +191,12 @@ namespace MelreTix.ViewModel
         /// <summary>
         /// The last WeChat entry from GetAllPayTypes, or null if there is none.
         /// </summary>
-        Netpower.AppBase.PayTypeInfo paytypewx;
+        Torlavex.AppBase.PayTypeInfo paytypewx;
 
         /// <summary>
         /// 微信支付方式
         /// </summary>
-        public Netpower.AppBase.PayTypeInfo PayTypeWx
+        public Torlavex.AppBase.PayTypeInfo PayTypeWx
         {
             get => paytypewx;
             set
@@ -212,12 +209,12 @@ namespace MelreTix.ViewModel
         /// <summary>
         /// The last Alipay entry from GetAllPayTypes, or null if there is none.
         /// </summary>
-        Netpower.AppBase.PayTypeInfo paytypeali;
+        Torlavex.AppBase.PayTypeInfo paytypeali;
 
         /// <summary>
         /// 支付宝支付方式
         /// </summary>
-        public Netpower.AppBase.PayTypeInfo PayTypeAli
+        public Torlavex.AppBase.PayTypeInfo PayTypeAli
         {
             get => paytypeali;
             set
