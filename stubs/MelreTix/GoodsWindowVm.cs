@@ -1,7 +1,7 @@
 // Stand-in for the vendor's MelreTix pay SDK view-model bases (not available here): the goods
 // list, the selection and the pay-mode and loading flags that the buy windows bind to, and the
-// steps a buy window runs: LoadDataAsync (goods, then the QR code) when it opens, PayCommand when
-// the user pays. UI-typed values are held as object so that the class also loads where WPF does
+// steps a buy window runs: LoadDataAsync (the goods) when it opens, PayCommand when the user pays
+// for the selected goods (a QR code to scan in QR pay mode, else the pay window). UI-typed values are held as object so that the class also loads where WPF does
 // not run (Mono).
 using System.Collections.ObjectModel;
 using System.Threading.Tasks;
@@ -25,7 +25,7 @@ namespace MelreTix
 
         protected GoodsWindowVm()
         {
-            PayCommand = new RelayCommand(async () => await OpenPayWindow());
+            PayCommand = new RelayCommand(async () => await (IsQrcodePayMode ? LoadQrcodeAsync() : OpenPayWindow()));
         }
 
         public abstract string WindowName { get; }
@@ -45,10 +45,9 @@ namespace MelreTix
         public Window Window { get => (Window)window; set => window = value; }
 
         /// <summary>Run by the buy window when it opens.</summary>
-        public async Task LoadDataAsync()
+        public Task LoadDataAsync()
         {
-            await LoadGoodsAsync();
-            await LoadQrcodeAsync();
+            return LoadGoodsAsync();
         }
 
         /// <summary>Shown while no goods could be had: an empty list.</summary>

@@ -1,6 +1,7 @@
 // Stand-in for the vendor's MelreTix pay SDK views and helpers (not available here): the sign-in
 // window (a plain window: there is no sign-in service), the review entry of the buy page and the
-// image loader for pack URIs.
+// image loader for pack URIs. Images are held as object so that the review entry also loads where
+// WPF does not run (Mono).
 using System;
 using System.Windows;
 using System.Windows.Media;
@@ -19,8 +20,10 @@ namespace MelreTix.EntityClass.Models
     {
         public string Question { get; set; }
         public string Answer { get; set; }
-        public ImageSource QuestionImage { get; set; }
-        public ImageSource AnswerImage { get; set; }
+        private object questionImage, answerImage;
+
+        public ImageSource QuestionImage { get => (ImageSource)questionImage; set => questionImage = value; }
+        public ImageSource AnswerImage { get => (ImageSource)answerImage; set => answerImage = value; }
     }
 }
 
