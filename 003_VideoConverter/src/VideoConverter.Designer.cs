@@ -1,4 +1,4 @@
-namespace VideoConverter
+namespace VideoConverter.WinForms
 {
     partial class VideoConverter
     {

@@ -6,7 +6,7 @@ using System.Text;
 using System.Threading;
 using System.Windows.Forms;
 
-namespace VideoConverter
+namespace VideoConverter.WinForms
 {
     public partial class VideoConverter : Form
     {

@@ -13,7 +13,6 @@ using System.Linq;
 using System.Net;
 using System.Text;
 using System.IO;
-using VideoConverter.PathControl.Lib;
 
 namespace VideoConverter.ABTest {
     public  class ABTest {

@@ -6,7 +6,6 @@ using Newtonsoft.Json;
 using System;
 using System.Net;
 using System.IO;
-using VideoConverter.PathControl.Lib;
 
 namespace VideoConverter.ABTest
 {

@@ -5,7 +5,7 @@ namespace VideoConverter.Enums
 {
     public enum GifConvertQualityType
     {
-        DefaultQuality,
+        Default,
         ClarityFirst,
         SizeFirst
     }

@@ -6,6 +6,7 @@
  */
 using System.ComponentModel;
 using System.Reflection;
+using System.Runtime.CompilerServices;
 using System.Windows;
 
 namespace VideoConverter.Mvvm
@@ -54,6 +55,14 @@ public class ViewModelBase : INotifyPropertyChanged
         {
             field = value;
             RaisePropertyChanged(propertyName);
+        }
+
+        /// <summary>
+        ///     字段统一修改，属性名取调用者的名称
+        /// </summary>
+        protected void Set<T>(ref T field, T value, [CallerMemberName] string propertyName = null)
+        {
+            Set(propertyName, ref field, value);
         }
 
         /// <summary>

@@ -17,7 +17,7 @@ public class TransPathUntil
     /// The directory is created even when fileName is null or empty; only after that is an empty
     /// string returned instead of a path.
     /// </summary>
-    public static string CreatUserRoleFilePath(string fileName, string directoryName, bool isAPPName = false)
+    public static string CreatUserRoleFilePath(string fileName, string directoryName = "", bool isAPPName = false)
     {
         var folder = CreateFileDirectoryIfNeed(directoryName, isAPPName);
         if (string.IsNullOrEmpty(fileName))

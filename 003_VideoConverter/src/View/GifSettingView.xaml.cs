@@ -24,8 +24,6 @@ using System.Windows.Input;
 using System.Windows.Media;
 using System.Windows.Shell;
 using VideoConverter.Mvvm;
-using VideoConverter.Resources;
-using VideoConverter.View.UserControls;
 using VideoConverter.ViewModel;
 using Clipboard = System.Windows.Clipboard;
 using Color = System.Windows.Media.Color;

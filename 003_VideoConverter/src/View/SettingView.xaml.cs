@@ -67,7 +67,7 @@ namespace VideoConverter.View
         /// </summary>
         private void LoadLanguage()
         {
-            var displays = UserLanguageExtend.GetLanguageList<UserLanguageEnum>().ToList();
+            var displays = UserLanguageExtend.GetLanguageList<Help.LanguageType>().ToList();
             // Add throws if two entries share a display name, since each name is a key.
             languageDic = new Dictionary<string, string>();
             // Clearing sets SelectedItem to null and raises SelectionChanged, which is why the

@@ -15,7 +15,6 @@ using System.Windows;
 using VideoConverter.FFmpeg.Util;
 using VideoConverter.FFmpegPlayer;
 using VideoConverter.Mvvm;
-using VideoConverter.Services;
 using VideoConverter.View;
 
 namespace VideoConverter.ViewModel

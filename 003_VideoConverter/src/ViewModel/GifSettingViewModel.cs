@@ -749,7 +749,7 @@ namespace VideoConverter.ViewModel
         /// <param name="value"></param>
         /// <param name="isW"></param>
         /// <returns></returns>
-        public string LimitResolutionInput(string value, bool isW)
+        public string LimitResolutionInput(string value, bool isW = false)
         {
             // An empty value counts as "0", and the value is capped at the source width or height;
             // text that is not a number makes Double.Parse throw.

@@ -11,9 +11,6 @@
 using HandyControl.Controls;
 using HandyControl.Tools.Extension;
 using Torlavex.AppBase;
-using Torlavex.AppBase.Analysis.SemHelp;
-using Torlavex.AppBase.Http;
-using Torlavex.Common;
 using Torlavex.Models.App;
 using MelreTix;
 using System;
@@ -25,21 +22,15 @@ using System.Windows;
 using System.Windows.Controls;
 using VideoConverter.ABTest;
 using VideoConverter.ABTest.SemHelp;
-using VideoConverter.FFmpeg.MediaHandler.MediaHandler;
-using VideoConverter.FFmpeg.MediaHandler.Util;
 using VideoConverter.Help;
 using VideoConverter.Language;
 using VideoConverter.Model;
 using VideoConverter.Models;
-using VideoConverter.Models.Base;
 using VideoConverter.Mvvm;
 using VideoConverter.TorlaVexHelp;
-using VideoConverter.Util;
 using VideoConverter.View;
-using VideoConverter.View.UC;
 using VideoConverterConfig;
 using Window = System.Windows.Window;
-using Torlavex.AppBase.MsmqClient;
 using System.Windows.Threading;
 using System.Media;
 using VideoConverter.FFmpeg.Util;
@@ -466,7 +457,7 @@ namespace VideoConverter.ViewModel
                 WindowTitle = LanguageHelper.GetValue("WindowTitle");
                 FFmpegUtil.SaveWaterPNGToLocationAsync();
             }
-            if (AccountConfig.PackageChannel == PublishPlatform.torlavex)
+            if (AccountConfig.PackageChannel == PublishPlatform.Torlavex)
             {
                 WindowTitle = LanguageHelper.GetValue("VideoFormatConverter");
             }
@@ -480,7 +471,7 @@ namespace VideoConverter.ViewModel
             WindowTitle = LanguageHelper.GetValue("VideoClipFormatFactory");
             TabVideo = LanguageHelper.GetValue("VideoClipConversion");
             TabAudio = LanguageHelper.GetValue("AudioClipConversion");
-            if (AccountConfig.PackageChannel == PublishPlatform.torlavex)
+            if (AccountConfig.PackageChannel == PublishPlatform.Torlavex)
             {
                 WindowTitle = LanguageHelper.GetValue("PowerFruitVideoClipFormatFactory");
             }

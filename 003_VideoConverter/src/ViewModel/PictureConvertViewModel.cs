@@ -8,7 +8,7 @@
  * copied into the format item of every listed file.
  */
 using MelreTix;
-using Netpower.AppBase;
+using Torlavex.AppBase;
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
@@ -23,7 +23,6 @@ using VideoConverter.Help;
 using VideoConverter.Language;
 using VideoConverter.Model;
 using VideoConverter.Mvvm;
-using VideoConverter.Tips;
 using VideoConverter.View;
 using VideoConverterConfig;
 

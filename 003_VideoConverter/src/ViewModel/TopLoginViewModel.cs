@@ -5,7 +5,7 @@
  * user changes and language changes all re-announce every derived property. The logout button's
  * visibility follows the login state, except on the release platform, where it stays hidden.
  */
-using Netpower.AppBase;
+using Torlavex.AppBase;
 using System;
 using System.Windows;
 using VideoConverter.Help;
@@ -94,7 +94,7 @@ namespace VideoConverter.ViewModel
             
             // The field initializer has already set IsVisLogOut to the login state; on the release
             // platform it is forced to false here, and OnVipChanged never changes it there.
-            if(AppManager.Current.AppInfo.Platform == Netpower.Models.App.PublishPlatform.Release)
+            if(AppManager.Current.AppInfo.Platform == Torlavex.Models.App.PublishPlatform.Release)
             {
                 IsVisLogOut = false;
             }
@@ -124,7 +124,7 @@ namespace VideoConverter.ViewModel
             this.RaisePropertyChanged(nameof(UserName));
             this.RaisePropertyChanged(nameof(Titles));
             this.RaisePropertyChanged(nameof(ButtonTitle));   //按钮值变更
-            if (AppManager.Current.AppInfo.Platform != Netpower.Models.App.PublishPlatform.Release)
+            if (AppManager.Current.AppInfo.Platform != Torlavex.Models.App.PublishPlatform.Release)
             {
                 IsVisLogOut = AppManager.Current.Account.IsLogin;
                 this.RaisePropertyChanged("IsVisLogOut");

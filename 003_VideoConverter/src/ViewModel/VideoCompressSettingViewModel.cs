@@ -128,7 +128,7 @@ namespace VideoConverter.ViewModel
             // Index 1 is the advanced tab; for a non-VIP user this dialog is closed with false
             // first, then the trial-limit view is shown modally. Its callback opens the purchase
             // page with a fixed source label.
-            if (index == 1 && !Netpower.AppBase.AppManager.Current.Account.User.IsVip)
+            if (index == 1 && !Torlavex.AppBase.AppManager.Current.Account.User.IsVip)
             {
                 CloseView(false);
                 View.TrialLimitView trialLimitView = new View.TrialLimitView(Language.LanguageHelper.GetValue("vipFunctionDescription"), () => {

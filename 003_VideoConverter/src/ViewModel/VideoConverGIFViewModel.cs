@@ -9,8 +9,6 @@
  * ShowTransFinishTrip.
  */
 using Torlavex.AppBase;
-using Torlavex.Common.EvritraAccount.Help;
-using Torlavex.Common.Utility.Util;
 using MelreTix;
 using System;
 using System.Collections.Generic;
@@ -24,7 +22,6 @@ using VideoConverter.Help;
 using VideoConverter.Language;
 using VideoConverter.Model;
 using VideoConverter.Mvvm;
-using VideoConverter.UI.HandyControl;
 using VideoConverter.View;
 using VideoConverterConfig;
 

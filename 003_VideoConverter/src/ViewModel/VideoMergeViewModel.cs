@@ -29,7 +29,6 @@ using System.Windows;
 using VideoConverter.View;
 using VideoConverterConfig;
 using VideoConverter.Mvvm;
-using VideoConverter.Models.General;
 
 namespace VideoConverter.ViewModel
 {
