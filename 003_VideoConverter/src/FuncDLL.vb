@@ -165,6 +165,13 @@ Namespace VideoConverter
 		End Enum
 
 		''' <summary>
+		''' Virtual-key codes passed to GetKeyState.
+		''' </summary>
+		Public Enum KeyAction As Integer
+			VK_LBUTTON = 1
+		End Enum
+
+		''' <summary>
 		''' Hook callbacks should return the result of CallNextHookEx so other hooks still receive
 		''' the event.
 		''' </summary>

@@ -1,3 +1,6 @@
+Imports VideoConverter.FormStyleFunc
+Imports VideoConverter.UConut
+
 Namespace VideoConverter
 Public Class OptionForm
 

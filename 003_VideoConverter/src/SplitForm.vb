@@ -65,6 +65,15 @@ Public Class SplitForm
 		AddHandler Me.TitleLab.SizeChanged, AddressOf TitleLab_TextChanged
 	End Sub
 
+	''' <summary>
+	''' Shows the split settings of the items, each starting from its own split by time or number.
+	''' </summary>
+	Public Overloads Function ShowDialog(ByVal items As List(Of PlayListItem)) As DialogResult
+		_items = items
+		_splitOption = items.ConvertAll(Function(item) New SplitOption(item.SplitByTime, item.SplitByNumber))
+		Return MyBase.ShowDialog()
+	End Function
+
 	Private Sub ExitBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitBtn.Click
 		Me.Close()
 	End Sub

@@ -230,6 +230,18 @@ Public Class TrimForm
     ''' Builds _items and _trimInfo as parallel lists, one entry per top-level item. A selected
     ''' group child only marks its parent selected and gets no entry of its own.
     ''' </summary>
+    ''' <summary>
+    ''' Shows the trim dialog for the top-level items of the list. Returns their spans, one
+    ''' TrimInfo per item in list order, on OK and Nothing otherwise; selectIndex gets the item
+    ''' shown last.
+    ''' </summary>
+    Public Overloads Function ShowDialog(ByVal items As List(Of PlayListItem), ByRef selectIndex As Integer) As List(Of TrimInfo)
+        LoadVideoInfo(items)
+        Dim result As DialogResult = MyBase.ShowDialog()
+        selectIndex = ImgPreList.SelectedIndex
+        Return If(result = DialogResult.OK, _trimInfo, Nothing)
+    End Function
+
     Private Sub LoadVideoInfo(ByVal items As List(Of PlayListItem))
 
         Me._items = New List(Of PlayListItem)

@@ -1,4 +1,4 @@
-Imports StructDLL
+Imports VideoConverter.StructDLL
 Imports FormSkin
 Namespace VideoConverter
     Partial Public Class VideoEditForm

@@ -2,6 +2,8 @@ Imports System.Reflection
 Imports System.Runtime.InteropServices
 Imports VideoConverter.Controls
 Imports VideoConverter.CustContrls
+Imports VideoConverter.StructDLL
+Imports VideoConverter.VideoPlay
 
 Namespace VideoConverter
 Partial Public Class VideoEditForm

@@ -1,6 +1,6 @@
 Imports System.Runtime.InteropServices
 Imports VideoConverter.CustContrls
-Imports StructDLL
+Imports VideoConverter.StructDLL
 Imports VideoConverter.ProFile.Controls
 
 Namespace VideoConverter.Convercer

@@ -14,10 +14,10 @@ Namespace VideoConverter.ProFile.Controls
             pan_device = New Panel()
             pan_sub = New Panel()
             txt_input = New TextBox()
-            btn_search = New XuImageButton0()
-            btn_down = New XuImageButton0()
-            btn_up = New XuImageButton0()
-            btn_custom = New XuImageButton0()
+            btn_search = New VideoConverter.Controls.XuImageButton()
+            btn_down = New VideoConverter.Controls.XuImageButton()
+            btn_up = New VideoConverter.Controls.XuImageButton()
+            btn_custom = New VideoConverter.Controls.XuImageButton()
             SuspendLayout()
             ' 
             ' pan_format
@@ -139,13 +139,13 @@ Namespace VideoConverter.ProFile.Controls
 
         End Sub
 
-        Friend WithEvents btn_custom As XuImageButton0
+        Friend WithEvents btn_custom As VideoConverter.Controls.XuImageButton
 
-        Friend btn_down As XuImageButton0
+        Friend btn_down As VideoConverter.Controls.XuImageButton
 
-        Friend WithEvents btn_search As XuImageButton0
+        Friend WithEvents btn_search As VideoConverter.Controls.XuImageButton
 
-        Friend btn_up As XuImageButton0
+        Friend btn_up As VideoConverter.Controls.XuImageButton
 
         Friend WithEvents pan_device As Panel
 

@@ -90,7 +90,7 @@ Namespace VideoConverter.ProFile.Controls
 				item.ThumbnailsImage = _groupImages(pGroup.icon).Image
 				item.Title = pGroup.title
 				item.ShowDescription = False
-				_profileBox.AddItem(item, Nothing)
+				_profileBox.AddItem(item)
 			Next
 
 		End Sub

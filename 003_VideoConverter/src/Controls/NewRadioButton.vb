@@ -1,0 +1,52 @@
+Namespace VideoConverter.Controls
+''' <summary>
+''' A RadioButton drawn with skin images, like NewCheckButton: the Yes set while checked, the No
+''' set while not. Without images it draws as a plain RadioButton.
+''' </summary>
+Public Class NewRadioButton
+    Inherits RadioButton
+
+    Private _mouseOn As Boolean
+    Private _mouseDown As Boolean
+
+    Public Property YesBtnNormal As Bitmap
+    Public Property YesBtnMouseOn As Bitmap
+    Public Property YesBtnMouseDown As Bitmap
+    Public Property YesBtnDisabled As Bitmap
+    Public Property NoBtnNormal As Bitmap
+    Public Property NoBtnMouseOn As Bitmap
+    Public Property NoBtnMouseDown As Bitmap
+    Public Property NoBtnDisabled As Bitmap
+
+    Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+        Dim states As Bitmap() = If(Checked, {YesBtnNormal, YesBtnMouseOn, YesBtnMouseDown, YesBtnDisabled}, {NoBtnNormal, NoBtnMouseOn, NoBtnMouseDown, NoBtnDisabled})
+        Dim image As Bitmap = ImageCheckPainter.Pick(states, Enabled, _mouseDown, _mouseOn)
+        If image Is Nothing Then
+            MyBase.OnPaint(e)
+        Else
+            OnPaintBackground(e)
+            ImageCheckPainter.Draw(Me, e.Graphics, image)
+        End If
+    End Sub
+
+    Protected Overrides Sub OnMouseEnter(ByVal e As EventArgs)
+        _mouseOn = True
+        MyBase.OnMouseEnter(e)
+    End Sub
+
+    Protected Overrides Sub OnMouseLeave(ByVal e As EventArgs)
+        _mouseOn = False
+        MyBase.OnMouseLeave(e)
+    End Sub
+
+    Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+        _mouseDown = True
+        MyBase.OnMouseDown(e)
+    End Sub
+
+    Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
+        _mouseDown = False
+        MyBase.OnMouseUp(e)
+    End Sub
+End Class
+End Namespace
