@@ -730,7 +730,7 @@ Public Class ElementObject
                     If File.Exists(PicPathStr(P1)) Then
                         ' New Bitmap(path) keeps the file open until the bitmap is disposed, which
                         ' ClearBmp does.
-                        PicArray(P1) = New Bitmap(PicPathStr(P1))
+                        PicArray(P1) = New Bitmap(PicPathStr(P1).Replace("\"c, IO.Path.DirectorySeparatorChar))
                     End If
                 End If
             Next

@@ -56,7 +56,7 @@ Partial Public Class ImagePreviewList
     End Sub
 
     Public Sub AddImage(fileName As String)
-        Dim bitmap As Bitmap = New Bitmap(fileName)
+        Dim bitmap As Bitmap = New Bitmap(fileName.Replace("\"c, IO.Path.DirectorySeparatorChar))
         ' GetThumbnailImage requires an abort callback, and this one never asks to stop; disposing
         ' the full bitmap afterwards releases the file.
         Dim img As Image = bitmap.GetThumbnailImage(Me.ElementImgSize.Width, Me.ElementImgSize.Height, Function() False, IntPtr.Zero)

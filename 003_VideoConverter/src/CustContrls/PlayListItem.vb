@@ -1352,7 +1352,7 @@ Namespace VideoConverter.CustContrls
                 Try
                     ' A path to a missing file leaves the current thumbnail unchanged.
                     If File.Exists(ThumbnailImagePath) Then
-                        bmp = New Bitmap(ThumbnailImagePath)
+                        bmp = New Bitmap(ThumbnailImagePath.Replace("\"c, IO.Path.DirectorySeparatorChar))
                     End If
                 Catch ex As Exception
                     MessageBox.Show("Failed to create image." & vbLf & ex.Message)

@@ -280,7 +280,7 @@ Namespace VideoConverter.ProFile.Controls
 				Return False
 			End If
 
-			Dim dir As String = System.IO.Path.GetDirectoryName(fileName)
+			Dim dir As String = System.IO.Path.GetDirectoryName(fileName.Replace("\"c, IO.Path.DirectorySeparatorChar))
 
 			Try
 				Dim xmlDoc As New XmlDocument
@@ -296,7 +296,7 @@ Namespace VideoConverter.ProFile.Controls
 					If String.IsNullOrEmpty(imagePath) OrElse Not File.Exists(imagePath) Then
 						Return False
 					End If
-					Dim userImage As Image = Image.FromFile(imagePath)
+					Dim userImage As Image = Image.FromFile(imagePath.Replace("\"c, IO.Path.DirectorySeparatorChar))
 					Dim groupNode As XmlNode = node.SelectSingleNode("Item")
 					If groupNode Is Nothing Then
 						Return False
@@ -387,6 +387,7 @@ Namespace VideoConverter.ProFile.Controls
 		End Function
 
 		Private Sub LoadSkinsForProfile(ByVal skinPath As String)
+			skinPath = skinPath.Replace("\"c, IO.Path.DirectorySeparatorChar)
 			If Not Directory.Exists(skinPath) Then
 				Return
 			End If
