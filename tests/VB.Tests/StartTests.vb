@@ -1,0 +1,75 @@
+Imports Microsoft.Win32
+Imports VideoConverter.Controls
+Imports VideoConverter.Convercer
+
+''' <summary>
+''' The start of the VB program, run as Sub Main runs it, with a timer standing in for the user:
+''' it dismisses the register dialog, reads the main window once the profiles are in, closes it
+''' and answers Yes to the quit question.
+''' </summary>
+Public Class StartTests
+    Private ReadOnly _settingsFile As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), ReleaseInfo.CompanyName, ReleaseInfo.ProductName, "VideoSetting.bin")
+
+    Public Sub New()
+        ProgramFolder.InstallRuntimeData()
+        Registry.CurrentUser.DeleteSubKeyTree(ReleaseInfo.KeyPath, False)
+        File.Delete(_settingsFile)
+        SysSetInfo.LoadSucess = False
+    End Sub
+
+    <Fact>
+    Public Sub Main_OpensMainFormUnregistered_WithTheProfileGroups_AndSavesOnClose()
+        Dim registerShown As Boolean = False
+        Dim title As String = Nothing
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick,
+            Sub()
+                For Each form As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                    If TypeOf form Is Regist Then
+                        registerShown = True
+                        form.Close()
+                    ElseIf TypeOf form Is ShowMessage Then
+                        form.DialogResult = DialogResult.Yes
+                    End If
+                Next
+                Dim main As MainForm = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
+                If main IsNot Nothing AndAlso title Is Nothing AndAlso registerShown AndAlso ConverterManager.ConvertProFile.ProfileInfos_Display.Count > 0 Then
+                    title = main.Controls.Find("TitleLab", True)(0).Text
+                    ' Closed after this tick: the quit question is modal, and a tick does not come
+                    ' again while one runs.
+                    main.BeginInvoke(New Action(AddressOf main.Close))
+                End If
+            End Sub
+        timer.Start()
+        Program.Main()
+        timer.Stop()
+
+        Assert.True(registerShown)
+        Assert.Equal(1, SysSetInfo.SysUserSetInfo.IsRegist)
+        Assert.Equal("Drabeto Total Video Converter - Unregistered", title)
+        Dim profiles As ProFile.Controls.ProfileManager = ConverterManager.ConvertProFile
+        Assert.Equal({"Recent", "Video", "Audio", "Mobile"}, profiles.AllGroups.Select(Function(g) g.title).ToArray())
+        Assert.Equal({"AVI Video", "MP4 Video"}, profiles.GetProfileInfos(1).Select(Function(p) p.DisplayName).OrderBy(Function(n) n).ToArray())
+        Assert.Equal("mp4", profiles.GetProfileInfo(ReleaseInfo.DefaultProfileID).ExtName)
+        Assert.True(File.Exists(_settingsFile))
+    End Sub
+
+    <Fact>
+    Public Sub SkinnedDialog_TakesItsTextsFromTheLanguageFile()
+        SysSetInfo.LoadSysSetInfo()
+        Using dialog As New Regist()
+            Assert.Equal("Register", DirectCast(dialog.Controls.Find("RegistNowBtn", True)(0), XuImageButton).Caption)
+            Assert.Equal("License email:", dialog.Controls.Find("LicensedEMail_Label", True)(0).Text)
+            Assert.Equal(New Size(558, 378), dialog.Size)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConversionStateMessage_ReachesTheListItem()
+        SysSetInfo.LoadSysSetInfo()
+        Using item As New CustContrls.PlayListItem()
+            FuncDLL.SendMessage(item.Handle, CustContrls.PlayListItem.MSG_CONVERTER_CHANGE, ConvertStates.FORBIDDEN, IntPtr.Zero)
+            Assert.Equal(ConvertStates.FORBIDDEN, item.ConvertState)
+        End Using
+    End Sub
+End Class
