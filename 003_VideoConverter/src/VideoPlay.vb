@@ -159,7 +159,7 @@ Public Class VideoPlay
         Dim item As New MediaItem
         ' There is no bounds check. ArrayIndex must be below the item count, and a buffer must be
         ' allocated.
-        Dim p As New IntPtr(_pMediaItemsArray.ToInt32() + Marshal.SizeOf(GetType(MediaItem)) * ArrayIndex)
+        Dim p As New IntPtr(_pMediaItemsArray.ToInt64() + Marshal.SizeOf(GetType(MediaItem)) * ArrayIndex)
         Dim obj As Object = Marshal.PtrToStructure(p, GetType(MediaItem))
         If obj Is Nothing Then
             Return Nothing
@@ -325,7 +325,7 @@ Public Class VideoPlay
         For i = 0 To Me._mediaItemsArrayNum - 1
 
             If ArryIndex < 0 OrElse i <> ArryIndex Then
-                Dim p As New IntPtr(_pMediaItemsArray.ToInt32() + Marshal.SizeOf(GetType(MediaItem)) * i)
+                Dim p As New IntPtr(_pMediaItemsArray.ToInt64() + Marshal.SizeOf(GetType(MediaItem)) * i)
                 Dim obj As Object = Marshal.PtrToStructure(p, GetType(MediaItem))
                 If obj Is Nothing Then
                     item = Nothing
@@ -416,7 +416,7 @@ Public Class VideoPlay
 
                     ' The stride here is Cbsize, while the allocation and getItem use
                     ' Marshal.SizeOf. The two must be equal for items to land where they are read.
-                    Dim newPtr As New IntPtr(_pMediaItemsArray.ToInt32() + item.Cbsize * i)
+                    Dim newPtr As New IntPtr(_pMediaItemsArray.ToInt64() + item.Cbsize * i)
                     Marshal.StructureToPtr(item, newPtr, False)
                 Next
 

@@ -329,7 +329,7 @@ Namespace VideoConverter.Convercer
             Dim size As Integer = Marshal.SizeOf(GetType(MediaItem)) * mediaInfoArr.Length
             Dim infoPtr As IntPtr = Marshal.AllocHGlobal(size)
             For i As Integer = 0 To mediaInfoArr.Length - 1
-                Dim itemPtr As New IntPtr(infoPtr.ToInt32() + mediaInfoArr(i).Cbsize * i)
+                Dim itemPtr As New IntPtr(infoPtr.ToInt64() + mediaInfoArr(i).Cbsize * i)
                 Marshal.StructureToPtr(mediaInfoArr(i), itemPtr, False)
             Next
             Return infoPtr
