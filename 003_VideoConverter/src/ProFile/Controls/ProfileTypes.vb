@@ -81,7 +81,7 @@ Public Class ProfileToolStrip
 
     Public Sub New(ByVal box As ProfileBox)
         Padding = Padding.Empty
-        Dim host As New ToolStripControlHost(box) With {.AutoSize = False, .Margin = Padding.Empty, .Padding = Padding.Empty, .Size = box.Size}
+        Dim host As New ToolStripControlHost(box) With {.AutoSize = False, .ControlAlign = ContentAlignment.TopLeft, .Margin = Padding.Empty, .Padding = Padding.Empty, .Size = box.Size}
         AddHandler box.SizeChanged, Sub() host.Size = box.Size
         Items.Add(host)
     End Sub
