@@ -1141,7 +1141,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub TrimBtn_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TrimBtn.Click
+    Private Sub TrimBtn_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TrimBtn.Click, trimToolStripMenuItem.Click, ClipMenuItem.Click
         ' With On Error Resume Next, any failing statement in this handler is skipped and the next
         ' one runs, so a partial trim update can still reach SortItems at the end.
         On Error Resume Next

@@ -187,6 +187,12 @@ Public Class ShowMessage
         Me.YesBtn.Parent = Me.MainImage
 
         Me.ckb_messageNextShow.Parent = MainImage
+        ' Only the buttons that the caller asked for, and the check box where it asked for one.
+        Me.OkBtn.Visible = Me.ShowOK
+        Me.CancelBtn.Visible = Me.ShowCanel
+        Me.NoBtn.Visible = Me.ShowNO
+        Me.YesBtn.Visible = Me.ShowYes
+        Me.ckb_messageNextShow.Visible = Me.ShowCheckBox
         Me.HintImageA.BackColor = Color.Transparent
         Me.HintImageB.BackColor = Color.Transparent
         Me.HintImageC.BackColor = Color.Transparent
