@@ -40,7 +40,9 @@ Partial Public Class VideoEditForm
         If ImgPreList.SelectedIndex < 0 OrElse ImgPreList.SelectedIndex >= _itemOptions.Count Then
             Return
         End If
-        Dim boxed As Object = _itemOptions(ImgPreList.SelectedIndex)
+        ' Boxed as ValueType, not Object: VB copies a boxed structure at each Object assignment or
+        ' argument, and SetValue would then set the field of a copy.
+        Dim boxed As ValueType = _itemOptions(ImgPreList.SelectedIndex)
         Dim field As Reflection.FieldInfo = GetType(MediaItem).GetField(tag)
         field.SetValue(boxed, Convert.ChangeType(value, field.FieldType))
         SaveConfigTemp(DirectCast(boxed, MediaItem))
@@ -85,8 +87,14 @@ Partial Public Class VideoEditForm
         Next
     End Sub
 
+    ''' <summary>
+    ''' Plays the newly selected clip from its start, as the trim dialog does: the play bar then
+    ''' holds the clip length that the fade tracks are capped by.
+    ''' </summary>
     Private Sub ImgPreList_SelectedChanged(ByVal sender As Object, ByVal e As EventArgs)
         StopBtn_Click(StopBtn, EventArgs.Empty)
+        PlayBtn.BtnState = True
+        PlayBtn_Click(PlayBtn, EventArgs.Empty)
         SetEditData()
     End Sub
 
@@ -135,5 +143,127 @@ Partial Public Class VideoEditForm
         SaveConfigTemp(itm)
         isWater = False
     End Sub
+
+    ''' <summary>
+    ''' Fades the form in after a restore (DefWndProc sets Opacity to 0 and starts the timer).
+    ''' </summary>
+    Private Sub StartTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles StartTimer.Tick
+        Opacity += 0.5
+        If Opacity >= 1 Then
+            StartTimer.Enabled = False
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The crop tab back to the whole picture at its original aspect.
+    ''' </summary>
+    Private Sub CropResetBtn_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CropResetBtn.Click
+        Dim itm As MediaItem = _itemOptions(ImgPreList.SelectedIndex)
+        itm.CropX = 0
+        itm.CropY = 0
+        itm.CropW = itm.Info.m_Width
+        itm.CropH = itm.Info.m_Height
+        itm.ViewType = ViewTypes.Original
+        SaveConfigTemp(itm)
+        VideoPlayer.SetCrop(itm.CropX, itm.CropY, itm.CropW, itm.CropH)
+        SetEditData()
+    End Sub
+
+    ''' <summary>
+    ''' The 3D tab back to no 3D effect (arg1 = NoneValue marks it off).
+    ''' </summary>
+    Private Sub btn_effectReset3D_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btn_effectReset3D.Click
+        Dim itm As MediaItem = _itemOptions(ImgPreList.SelectedIndex)
+        itm.EffectID_3d = Effects_3D.Turn_off_3D_Effect
+        itm.PEffectArgs_3D = New EffectsArgs With {.arg1 = NoneValue}
+        SaveConfigTemp(itm)
+        SetEditData()
+    End Sub
+
+    ''' <summary>
+    ''' The audio tab back to the original volume without fades.
+    ''' </summary>
+    Private Sub btn_audioReset_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btn_audioReset.Click
+        Dim itm As MediaItem = _itemOptions(ImgPreList.SelectedIndex)
+        itm.Volume = 1
+        itm.FadeIn_length = 0
+        itm.FadeOut_length = 0
+        SaveConfigTemp(itm)
+        SetEditData()
+    End Sub
+
+    ''' <summary>
+    ''' Picks the picture of an image watermark for the selected clip.
+    ''' </summary>
+    Private Sub ImageWaterBtn_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ImageWaterBtn.Click
+        Using dialog As New OpenFileDialog With {.Filter = "Image files|*.png;*.jpg;*.jpeg;*.bmp;*.gif"}
+            If dialog.ShowDialog(Me) <> DialogResult.OK Then
+                Return
+            End If
+            Dim itm As MediaItem = _itemOptions(ImgPreList.SelectedIndex)
+            Dim info As WatermarkInfo = itm.WaterMarkInfo
+            info.watermartType = Water_Type.WATERMARK_TYPE_IMAGE
+            info.waterImage = dialog.FileName
+            info.m_changed_flag = WATERMARK_FLAG.WATERMARK_FLAG_CHANGE_IMAGE
+            itm.WaterMarkInfo = info
+            isWater = True
+            SaveConfigTemp(itm)
+            isWater = False
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Picks the font and colour of a text watermark for the selected clip.
+    ''' </summary>
+    Private Sub WaterFontBtn_Click(ByVal sender As Object, ByVal e As EventArgs) Handles WaterFontBtn.Click
+        Dim itm As MediaItem = _itemOptions(ImgPreList.SelectedIndex)
+        Dim info As WatermarkInfo = itm.WaterMarkInfo
+        Using dialog As New FontDialog With {.ShowColor = True, .Color = Color.FromArgb(info.fontInfo.fontColor),
+                                             .Font = New Font(info.fontInfo.fontName, info.fontInfo.fontSize, CType(info.fontInfo.fontStyle, System.Drawing.FontStyle))}
+            If dialog.ShowDialog(Me) <> DialogResult.OK Then
+                Return
+            End If
+            info.fontInfo.fontName = dialog.Font.Name
+            info.fontInfo.fontSize = CInt(dialog.Font.Size)
+            info.fontInfo.fontStyle = CType(dialog.Font.Style, StructDLL.FontStyle)
+            info.fontInfo.fontColor = dialog.Color.ToArgb()
+            info.m_changed_flag = WATERMARK_FLAG.WATERMARK_FLAG_CHANGE_IMAGE
+        End Using
+        itm.WaterMarkInfo = info
+        isWater = True
+        SaveConfigTemp(itm)
+        isWater = False
+    End Sub
+
+    ''' <summary>
+    ''' Gives every clip the selected clip's watermark. The area keeps its place relative to
+    ''' each clip's cropped picture, so it lands on the same spot of a smaller or larger video.
+    ''' </summary>
+    Private Sub ApplytoallBtn_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ApplytoallBtn.Click
+        Dim source As MediaItem = _itemOptions(ImgPreList.SelectedIndex)
+        For i As Integer = 0 To _itemOptions.Count - 1
+            If i = ImgPreList.SelectedIndex OrElse _itemOptions(i).VideoDisable = 1 Then
+                Continue For
+            End If
+            Dim itm As MediaItem = _itemOptions(i)
+            itm.WaterMarkInfo = ScaleWatermark(source.WaterMarkInfo, source.CropW, source.CropH, itm.CropW, itm.CropH)
+            _itemOptions(i) = itm
+            _itemWaterSelect(i) = _itemWaterSelect(ImgPreList.SelectedIndex)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The watermark moved from a w x h picture onto a toW x toH one, area scaled in proportion.
+    ''' </summary>
+    Friend Shared Function ScaleWatermark(ByVal info As WatermarkInfo, ByVal w As Integer, ByVal h As Integer, ByVal toW As Integer, ByVal toH As Integer) As WatermarkInfo
+        If w > 0 AndAlso h > 0 Then
+            info.water_X = CInt(CLng(info.water_X) * toW \ w)
+            info.water_W = CInt(CLng(info.water_W) * toW \ w)
+            info.water_Y = CInt(CLng(info.water_Y) * toH \ h)
+            info.water_H = CInt(CLng(info.water_H) * toH \ h)
+        End If
+        info.m_changed_flag = WATERMARK_FLAG.WATERMARK_FLAG_CHANGE_ALL
+        Return info
+    End Function
 End Class
 End Namespace
