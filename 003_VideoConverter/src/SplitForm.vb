@@ -71,6 +71,8 @@ Public Class SplitForm
 	Public Overloads Function ShowDialog(ByVal items As List(Of PlayListItem)) As DialogResult
 		_items = items
 		_splitOption = items.ConvertAll(Function(item) New SplitOption(item.SplitByTime, item.SplitByNumber))
+		' Load fills the preview list again each time the dialog is shown.
+		ImgPreList.Clear()
 		Return MyBase.ShowDialog()
 	End Function
 

@@ -237,6 +237,8 @@ Public Class TrimForm
     ''' </summary>
     Public Overloads Function ShowDialog(ByVal items As List(Of PlayListItem), ByRef selectIndex As Integer) As List(Of TrimInfo)
         LoadVideoInfo(items)
+        ' Load fills the preview list again each time the dialog is shown.
+        ImgPreList.Clear()
         Dim result As DialogResult = MyBase.ShowDialog()
         selectIndex = ImgPreList.SelectedIndex
         Return If(result = DialogResult.OK, _trimInfo, Nothing)

@@ -19,6 +19,8 @@ Partial Public Class VideoEditForm
         Else
             SetTab(TabEffectPanel, TabEffectBtn)
         End If
+        ' Load fills the preview list again each time the dialog is shown.
+        ImgPreList.Clear()
         Return MyBase.ShowDialog()
     End Function
 
