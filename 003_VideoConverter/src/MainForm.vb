@@ -753,14 +753,16 @@ Partial Public Class MainForm
             playListView.Visible = True
             mergeFilesCheckPanel.Visible = True
             StartConverterBtn.Enabled = True
+            ' The menu items take True, not the buttons' Enabled: files come in while the progress
+            ' dialog is modal, and Mono reads every control of this form as disabled meanwhile.
             TrimBtn.Enabled = True
-            ClipMenuItem.Enabled = TrimBtn.Enabled
+            ClipMenuItem.Enabled = True
             trimToolStripMenuItem.Enabled = ClipMenuItem.Enabled
             SplitBtn.Enabled = True
-            SplitMenuItem.Enabled = SplitBtn.Enabled
+            SplitMenuItem.Enabled = True
             splitToolStripMenuItem.Enabled = SplitMenuItem.Enabled
             EditBtn.Enabled = True
-            EditMenuItem.Enabled = EditBtn.Enabled
+            EditMenuItem.Enabled = True
             editToolStripMenuItem1.Enabled = EditMenuItem.Enabled
 
             deleteAllToolStripMenuItem.Enabled = True
