@@ -6,7 +6,7 @@ Partial Public Class FrmProcess
         InitializeComponent()
 
         ' The form's Name picks the file, e.g. skins\<skin>\FrmProcess.gif; a missing file throws.
-        picMain.Image = Image.FromFile(Application.StartupPath & "\skins\" & AppInfo.SysSetInfo.SysUserSetInfo.Options.SkinStr & "\" & Name & ".gif".Replace("\"c, IO.Path.DirectorySeparatorChar))
+        picMain.Image = Image.FromFile((Application.StartupPath & "\skins\" & AppInfo.SysSetInfo.SysUserSetInfo.Options.SkinStr & "\" & Name & ".gif").Replace("\"c, IO.Path.DirectorySeparatorChar))
         picMain.Location = New Point(0, 0)
         Width = picMain.Width
         Height = picMain.Height
