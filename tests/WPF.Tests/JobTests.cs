@@ -1,14 +1,21 @@
-// One test a job of the WPF program, through the code its view models call (ConvertHelp,
-// Video2TransHelp, then FFmpegUtil), on inputs made with ffmpeg; outputs read back with ffprobe.
+// One test a job of the WPF program, through its view models where they load under Mono, else the
+// code they call (ConvertHelp, Video2TransHelp), then FFmpegUtil, on inputs made with ffmpeg;
+// outputs read back with ffprobe.
 // The account stand-in is not VIP, so the trial's watermark and length limits apply.
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Threading.Tasks;
 using System.Windows;
+using Newtonsoft.Json.Linq;
 using VideoConverter.Enums;
 using VideoConverter.FFmpeg.Util;
 using VideoConverter.Help;
 using VideoConverter.Model;
+using VideoConverter.ViewModel;
+using VideoConverterConfig;
 using Xunit;
 
 namespace WPF.Tests
@@ -116,25 +123,129 @@ namespace WPF.Tests
         }
 
         [Fact]
-        public void PictureConvert_WritesTheChosenTypeAndSize()
+        public async Task PictureConvert_KeepsThePicturesSizeOnAutoAndTakesAChosenOne()
         {
             string source = Input("picture.png", "-f lavfi -i testsrc=s=320x240 -frames:v 1");
-            var model = new MediaFileModel
+            // rows as BaseConverViewModel.AddFile loads a picture: its size as height*width
+            MediaFileModel Row(string name) => new MediaFileModel
             {
                 FilePath = source,
-                OutFileName = "picture",
-                MediaFormatItem = new MediaFormatItem { Foramt = "JPG", SoundQuality = ConvertHelp.GetPicResoult(ResolutionPicEnum.ResolutionOne) },
+                OutFileName = name,
+                FileFormat = "PNG",
+                Resolution = "240*320",
+                MediaFormatItem = new MediaFormatItem { Foramt = "png", SoundQuality = "240*320", BitRate = "240*320" },
             };
-            model.TransFileExportPath = Path.Combine(Out, "picture.jpg");
+            var viewModel = new PictureConvertViewModel();
+            MediaFileModel auto = Row("auto"), chosen = Row("chosen");
+            viewModel.MediaFiles.Add(auto);
+            viewModel.MediaFiles.Add(chosen);
+            viewModel.SuffixPicEnum = SuffixPicEnum.JPG;
+            JToken Picture(MediaFileModel row) => Stream(Probe(row.TransFileExportPath), "video");
 
-            string arguments = ConvertHelp.GetPicTransArgram(model, SuffixPicEnum.JPG, ResolutionPicEnum.ResolutionOne);
+            await viewModel.StartPicToFile(auto);
+            Assert.Equal("mjpeg", (string)Picture(auto)["codec_name"]);
+            Assert.Equal(320, (int)Picture(auto)["width"]);
+            Assert.Equal(240, (int)Picture(auto)["height"]);
 
-            Assert.Equal(0, Run(arguments, model.TransFileExportPath));
-            var probe = Probe(model.TransFileExportPath);
-            Assert.Equal("mjpeg", (string)Stream(probe, "video")["codec_name"]);
-            // GetPicTransArgram swaps the two halves of "480*360".
-            Assert.Equal(360, (int)Stream(probe, "video")["width"]);
-            Assert.Equal(480, (int)Stream(probe, "video")["height"]);
+            viewModel.ResolutionPicEnum = ResolutionPicEnum.ResolutionThree;
+            await viewModel.StartPicToFile(chosen);
+            Assert.Equal(1280, (int)Picture(chosen)["width"]);
+            Assert.Equal(720, (int)Picture(chosen)["height"]);
+
+            viewModel.ResolutionPicEnum = ResolutionPicEnum.Auto;
+            await viewModel.StartPicToFile(auto);
+            Assert.Equal(Path.Combine(Out, "auto_1.jpg"), auto.TransFileExportPath);
+            Assert.Equal(320, (int)Picture(auto)["width"]);
+            Assert.Equal(240, (int)Picture(auto)["height"]);
+        }
+
+        /// <summary>
+        /// VideoCompressViewModel.VideoCompress, the view model's own arguments and run, with the
+        /// settings dialog's choices as UpdateMediaFileWithSettings writes them (StartVideoCompress
+        /// ends in a WPF dialog, which Mono can't make).
+        /// </summary>
+        [Fact]
+        public async Task VideoCompress_WritesTheChosenSizeRateAndSampling()
+        {
+            string source = Video(2);
+            VideoInfo info = await FFmpegUtil.GetVideoInfo(source);
+            var input = new CompressFileInfo { FrameRate = info.FrameRate, SamplingRate = info.SamplingRate, Resolution = info.Resolution, Foramt = "MP4" };
+            var model = new VideoCompressFileModel
+            {
+                FilePath = source,
+                OutFileName = "compress",
+                FileFormat = "MP4",
+                Duration = info.Duration,
+                BitRate = info.BitRate,
+                VideoBitRate = info.VideoBitRate,
+                CompressFileInputInfo = input,
+                CompressFileOutInfo = input,
+            };
+            model.CompressFileOutInfo.Resolution = EnumHelp.GetEnumDescription(VideoResolution.Resolution240x160);
+            model.CompressFileOutInfo.FrameRate = EnumHelp.GetEnumDescription(RateEnum.TenFPS);
+            model.CompressFileOutInfo.SamplingRate = EnumHelp.GetEnumDescription(VideoSamplingRate.Rate22050Hz);
+            model.CompressFileOutInfo.IsByBitrate = true;
+            model.CompressFileOutInfo.BitratePercentage = 0.5;
+            var viewModel = new VideoCompressViewModel();
+            MethodInfo compress = typeof(VideoCompressViewModel).GetMethod("VideoCompress", BindingFlags.NonPublic | BindingFlags.Instance);
+
+            string outPath = await (Task<string>)compress.Invoke(viewModel, new object[] { model });
+
+            Assert.Equal(ConvertState.ConvertCompleted, model.ConvertState);
+            Assert.Equal(outPath, model.TransFileExportPath);
+            var probe = Probe(outPath);
+            Assert.Equal(240, (int)Stream(probe, "video")["width"]);
+            Assert.Equal(160, (int)Stream(probe, "video")["height"]);
+            Assert.Equal("10/1", (string)Stream(probe, "video")["r_frame_rate"]);
+            Assert.Equal(22050, (int)Stream(probe, "audio")["sample_rate"]);
+            Assert.InRange(Duration(probe), 1.8, 2.3);
+        }
+
+        /// <summary>
+        /// VideoMergeViewModel's merge command as the merge screen runs it, with an output size
+        /// taken from the format picker's data: one trial use, the checked rows joined in list
+        /// order and fitted into the chosen frame.
+        /// </summary>
+        [Fact]
+        public async Task VideoMerge_JoinsTheRowsInListOrderIntoThePickedSize()
+        {
+            string small = Input("small.mp4", "-f lavfi -i testsrc=d=1:s=160x120:r=25 -f lavfi -i sine=d=1 -c:v mpeg4 -c:a aac");
+            var viewModel = new VideoMergeViewModel();
+            foreach (string path in new[] { Video(2), small })
+            {
+                // a row as VideoMergeViewModel.AddFile loads it
+                VideoInfo info = await FFmpegUtil.GetVideoInfo(path);
+                viewModel.MediaFiles.Add(new MediaFileModel
+                {
+                    FilePath = path,
+                    FileName = "merge.mp4",
+                    MediaFormatItem = new MediaFormatItem { Foramt = "mp4", BitRate = info.BitRate, SoundQuality = info.Resolution },
+                    Resolution = info.Resolution,
+                    BitRate = info.BitRate,
+                    Duration = info.Duration,
+                    VideoBitRate = info.VideoBitRate,
+                    IsChecked = true,
+                });
+            }
+            // SetAllOutFormat keeps the picker's choice (FormatSettingView) as OutMediaFormat
+            var picker = new FormatSettingViewModel { MediaType = MediaType.Video };
+            picker.Loaded(null, null);
+            picker.FormatDetailSelectionChangedCommand.Execute(picker.Formats[0].FormatDetailInfos.Single(d => d.ForamtDesc == "360P"));
+            viewModel.OutMediaFormat = picker.FormatItem;
+            int uses = ValueBase.UseThe;
+            Assert.True(uses < 3);
+            string outPath = FileFomatHelper.DuplicateNameVerify(Path.Combine(Out, "merge"), ".mp4");
+
+            await Task.Run(() => viewModel.AllStartVideoMergeCommand.Execute(null));
+            for (int wait = 0; wait < 600 && !viewModel.IsCanMerge; wait++)
+                await Task.Delay(100);
+
+            Assert.Equal(uses + 1, ValueBase.UseThe);
+            var probe = Probe(outPath);
+            Assert.InRange(Duration(probe), 2.8, 3.3);
+            Assert.Equal(640, (int)Stream(probe, "video")["width"]);
+            Assert.Equal(360, (int)Stream(probe, "video")["height"]);
+            Assert.NotNull(Stream(probe, "audio"));
         }
 
         [Fact]

@@ -4,6 +4,7 @@
 using System;
 using System.IO;
 using System.Linq;
+using System.Xml.Serialization;
 using VideoConverter;
 using VideoConverter.Enums;
 using VideoConverter.FFmpeg.Util;
@@ -110,19 +111,45 @@ namespace WPF.Tests
             }
         }
 
+        /// <summary>
+        /// Program.Main loads the saved settings and their language before it makes the window,
+        /// whose view models read them: the output folder, the trial uses left, the VIP state.
+        /// </summary>
         [Fact]
-        public void Start_LoadsTheSettingsAndTheirLanguageFirst()
+        public void Start_LoadsTheSettingsBeforeTheWindowAndItsViewModels()
         {
-            ValueBase.SetLanguage("zh");
+            string folder = Path.Combine(Root, "saved-out");
+            var xml = new XmlSerializer(typeof(Setting));
+            Setting saved;
+            using (var file = File.OpenRead(ValueBase.settingPath))
+                saved = (Setting)xml.Deserialize(file);
+            saved.OutputFolder = folder;
+            saved.Language = "zh";
+            using (var file = File.Create(ValueBase.settingPath))
+                xml.Serialize(file, saved);
             LanguageHelper.LanguageSetting("en-US");
+            try
+            {
+                // Mono has no WPF: the start stops where it makes the application.
+                Exception noWindow = Record.Exception(() => Program.Main(new string[0]));
+                Assert.IsType<TypeLoadException>(noWindow);
+                Assert.Contains("System.Windows.Application", noWindow.Message);
 
-            Program.Main(new string[0]);
-
-            Assert.Equal(Out, ValueBase.OutputFolder);
-            Assert.Equal(Out, TransPathUntil.GetRootFolder());
-            Assert.Equal("zh-CN", LanguageHelper.Getlanguage);
-            ValueBase.SetLanguage("en-US");
-            LanguageHelper.LoadLanguage();
+                Assert.Equal(folder, ValueBase.OutputFolder);
+                Assert.Equal("zh-CN", LanguageHelper.Getlanguage);
+                var main = new MainWindowViewModel();
+                Assert.False(main.IsVip);
+                Assert.Equal("开通VIP", main.VipTitle);
+                var convert = new VideoConvertViewModel();
+                Assert.Equal(folder, convert.TargetOutPath);
+                Assert.Equal(3 - saved.UseThe, convert.NumberTrials);
+            }
+            finally
+            {
+                ValueBase.SetOutputFolder(Out);
+                ValueBase.SetLanguage("en-US");
+                LanguageHelper.LoadLanguage();
+            }
         }
     }
 }

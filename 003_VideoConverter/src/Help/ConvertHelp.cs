@@ -755,8 +755,8 @@ namespace VideoConverter.Help
         }
 
         /// <summary>
-        /// Builds the picture conversion command. The output size comes from SoundQuality or from
-        /// the chosen resolution, with width and height swapped. Without VIP, the watermark image
+        /// Builds the picture conversion command. The output size is the chosen resolution, as
+        /// width*height; Auto keeps the picture's own size. Without VIP, the watermark image
         /// is a second input overlaid at the centre. An empty size leaves -s out, so FFmpeg keeps
         /// the source size.
         /// </summary>
@@ -779,22 +779,15 @@ namespace VideoConverter.Help
             string inFile = mediaFileModel.FilePath;
             string pictureMaxSize = mediaFileModel.MediaFormatItem.SoundQuality;
             // If SoundQuality isn't "自动", the resolution choice replaces it. If the result is then
-            // "自动", either because Auto was chosen or because SoundQuality already held it,
-            // SoundQuality is used.
+            // "自动", either because Auto was chosen or because SoundQuality already held it, the
+            // size is left empty, so the picture keeps its own size.
             if (!pictureMaxSize.Equals("自动"))
             {
                 pictureMaxSize = GetPicResoult(resolutionPicEnum);
             }
             if (pictureMaxSize.Equals("自动"))
             {
-                pictureMaxSize = mediaFileModel.MediaFormatItem.SoundQuality;
-            }
-            string value = "";
-            if (!string.IsNullOrEmpty(pictureMaxSize))
-            {
-                // The two halves swap places, so "1280*720" becomes "720*1280".
-                value = pictureMaxSize.Split(new char[] { '*' }).First();
-                pictureMaxSize = pictureMaxSize.Split(new char[] { '*' }).Last() + "*" + value;
+                pictureMaxSize = "";
             }
             string transArg = "";
             if (false == Torlavex.AppBase.AppManager.Current.Account.User.IsVip)
@@ -807,7 +800,7 @@ namespace VideoConverter.Help
                 }
                 else
                 {
-                    // -s resizes the overlaid frame to the swapped size string.
+                    // -s resizes the overlaid frame to the chosen width*height.
                     transArg = "-hide_banner -loglevel warning -progress pipe:1 -i " + "\"" + inFile + "\"" + " -i " + FFmpegUtil.GetFFmpegWaterPng() + " -filter_complex \"[0:v][1:v]overlay = (W-w)/2:(H-h)/2\" -s " + pictureMaxSize + " " + "\"" + mediaFileModel.TransFileExportPath + "\" -y";
                 }
             }
@@ -820,7 +813,7 @@ namespace VideoConverter.Help
                 }
                 else
                 {
-                    // VIP output has no watermark input, and -s resizes it to the swapped size.
+                    // VIP output has no watermark input, and -s resizes it to the chosen size.
                     transArg = "-hide_banner -loglevel warning -progress pipe:1 -i " + "\"" + inFile + "\"" + " -s " + pictureMaxSize + " " + "\"" + mediaFileModel.TransFileExportPath + "\" -y";
                 }
             }
