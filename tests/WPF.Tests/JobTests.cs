@@ -41,14 +41,15 @@ namespace WPF.Tests
             };
         }
 
-        /// <summary>BaseConverViewModel.ToFFMpegConvert: the trial keeps two thirds of a file over 10 s.</summary>
-        private static int ConvertAudio(MediaFileModel model, ConvertType type)
+        /// <summary>
+        /// The audio screens' own run (BaseConverViewModel.ToFFMpegConvert, which the convert and
+        /// extract commands reach): the trial keeps two thirds of a file over 10 s.
+        /// </summary>
+        private static ConvertState ConvertAudio(MediaFileModel model, ConvertType type)
         {
-            double totalSeconds = type == ConvertType.AudioToConvert ? model.ClipInfo.StartToEnd.TotalSeconds : model.Duration.TotalSeconds;
-            if (totalSeconds > 10)
-                totalSeconds = totalSeconds * 2.0 / 3;
-            string parameter = ConvertHelp.GetAudioConvertArgram(model, totalSeconds, type);
-            return Run("-hide_banner -loglevel warning -progress pipe:1 " + parameter, model.TransFileExportPath);
+            BaseConverViewModel screen = type == ConvertType.AudioToConvert ? (BaseConverViewModel)new AudioConverViewModel() : new VideoExtractViewModel();
+            screen.ToFFMpegConvert(model).Wait();
+            return model.ConvertState;
         }
 
         [Fact]
@@ -81,7 +82,7 @@ namespace WPF.Tests
             model.MediaFormatItem.BitRate = "128";
             model.TransFileExportPath = Path.Combine(Out, "tone12.mp3");
 
-            Assert.Equal(0, ConvertAudio(model, ConvertType.AudioToConvert));
+            Assert.Equal(ConvertState.ConvertCompleted, ConvertAudio(model, ConvertType.AudioToConvert));
 
             var probe = Probe(model.TransFileExportPath);
             Assert.Equal("mp3", (string)probe["format"]["format_name"]);
@@ -95,7 +96,7 @@ namespace WPF.Tests
             MediaFileModel model = Loaded(Video(3), "mp3");
             model.TransFileExportPath = Path.Combine(Out, "extract.mp3");
 
-            Assert.Equal(0, ConvertAudio(model, ConvertType.AudioToExtract));
+            Assert.Equal(ConvertState.ConvertCompleted, ConvertAudio(model, ConvertType.AudioToExtract));
 
             var probe = Probe(model.TransFileExportPath);
             Assert.Equal("mp3", (string)probe["format"]["format_name"]);
@@ -254,7 +255,7 @@ namespace WPF.Tests
             MediaFileModel audio = Loaded(Input("tone6.wav", "-f lavfi -i sine=d=6"), "WAV");
             audio.ClipInfo = new VideoClipInfo { StartTime = TimeSpan.FromSeconds(2), EndTime = TimeSpan.FromSeconds(5), StartToEnd = TimeSpan.FromSeconds(3) };
             audio.TransFileExportPath = Path.Combine(Out, "tone-clip.wav");
-            Assert.Equal(0, ConvertAudio(audio, ConvertType.AudioToConvert));
+            Assert.Equal(ConvertState.ConvertCompleted, ConvertAudio(audio, ConvertType.AudioToConvert));
             Assert.InRange(Duration(Probe(audio.TransFileExportPath)), 2.9, 3.1);
 
             MediaFileModel video = Loaded(Video(2), "MKV", "160x120");
