@@ -123,8 +123,8 @@ namespace VideoConverter.Help
         }
         /// <summary>
         /// Maps the picture resolution choice to a "width*height" string, or to "自动" for Auto and
-        /// any unlisted value. GetPicTransArgram depends on that exact marker and on the '*'
-        /// separator when it splits the string.
+        /// any unlisted value. GetPicTransArgram depends on that exact marker, and hands the
+        /// "width*height" string to ffmpeg's -s as it is.
         /// </summary>
         public static string GetPicResoult(ResolutionPicEnum resolutionPicEnum)
         {
