@@ -33,7 +33,7 @@
 #define MSG_RENDER_END 0x7EA       /* to the window given by VideoConverter_SetMsgHWND */
 #define STATE_FAILED 5
 
-enum { E_OK, E_FAIL, E_OUTOFMEMORY, E_INVALIDARG, E_FILE_NOT_FOUND, E_OPEN_FILE_FAILED, E_NO_STREAM };
+enum { E_OK, E_FAIL, E_OUTOFMEMORY, E_INVALIDARG, E_FILE_NOT_FOUND, E_OPEN_FILE_FAILED, E_NO_STREAM, E_BUSY = 11 };
 
 typedef struct {
     int32_t m_bAudioStream;
@@ -459,6 +459,8 @@ static void video_chain(FILE *g, args_t *a, int *inputs, const MediaItem *it, co
             fprintf(g, ",drawtext=textfile=%s:font='%s':fontsize=%d:fontcolor=0x%06X@%.3f:x=%d:y=%d", path, font,
                     wm->water_H > 0 ? wm->water_H : wm->fontInfo.fontSize, wm->fontInfo.fontColor & 0xFFFFFF,
                     wm->transparency / 255.0, wm->water_X, wm->water_Y);
+            if (job->textfile)
+                unlink(job->textfile);
             free(job->textfile);
             job->textfile = strdup(path);
         }
@@ -482,13 +484,18 @@ static void video_chain(FILE *g, args_t *a, int *inputs, const MediaItem *it, co
     if (it->Brightness || it->Contrast || it->Satruation)
         fprintf(g, ",eq=brightness=%.3f:contrast=%.3f:saturation=%.3f", it->Brightness / 400.0,
                 1 + it->Contrast / 200.0, 1 + it->Satruation / 200.0);
-    static const char *effects[] = {"", ",hue=s=0", ",convolution=-2 -1 0 -1 1 1 0 1 2:-2 -1 0 -1 1 1 0 1 2:-2 -1 0 -1 1 1 0 1 2:-2 -1 0 -1 1 1 0 1 2",
-                                    ",negate", ",colorchannelmixer=.393:.769:.189:0:.349:.686:.168:0:.272:.534:.131,noise=alls=20:allf=t",
-                                    ",unsharp=5:5:1.5", ",boxblur=3:1"};
+    /* StructDLL.Effects: No_Effect, Gray, Emboss, Negative, Old_Film, Sharpen, Blur. */
+    static const char *effects[] = {
+        "", ",hue=s=0",
+        ",convolution=-2 -1 0 -1 1 1 0 1 2:-2 -1 0 -1 1 1 0 1 2:-2 -1 0 -1 1 1 0 1 2:-2 -1 0 -1 1 1 0 1 2",
+        ",negate", ",colorchannelmixer=.393:.769:.189:0:.349:.686:.168:0:.272:.534:.131,noise=alls=20:allf=t",
+        ",unsharp=5:5:1.5", ",boxblur=3:1"};
     if (it->EffectID > 0 && it->EffectID < (int)(sizeof effects / sizeof *effects))
         fprintf(g, "%s", effects[it->EffectID]);
     if (it->EffectID_3d > 0 && it->PEffectArgs_3D.arg1 != NONE_VALUE) {
         /* A second view shifted by the depth makes the pair the stereo3d filter arranges. */
+        /* StructDLL.Effects_3D: off, red/cyan, red/green, red/blue, yellow/blue, side by side,
+           top and bottom. */
         static const char *out3d[] = {"", "arcc", "argg", "arbg", "aybc", "sbsl", "abl"};
         int d = abs(it->PEffectArgs_3D.arg1) + 1;
         if (it->EffectID_3d < (int)(sizeof out3d / sizeof *out3d))
@@ -776,7 +783,7 @@ int VideoConverter_Render(const MediaItem *items, void *hParent, int width, int 
     pthread_mutex_lock(&lock);
     if (conv_thread_live && conv_pid > 0) {
         pthread_mutex_unlock(&lock);
-        return 11; /* E_BUSY */
+        return E_BUSY;
     }
     mode = RENDERING;
     play_duration = total;

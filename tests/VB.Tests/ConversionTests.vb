@@ -225,6 +225,25 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
+    Public Sub EditsOnTheItem_CropAndTrimSpans_ShapeTheOutput()
+        _s.Run({_s.Drop(1, _clip),
+                Function()
+                    Dim media As StructDLL.MediaItem = Item(0).ItemConfigInfo.MediaItemInfo
+                    media.CropX = 80
+                    media.CropY = 60
+                    media.CropW = 160
+                    media.CropH = 120
+                    Item(0).ItemConfigInfo.MediaItemInfo = media
+                    ' As the trim dialog's result is stored (MainForm.TrimBtn_Click).
+                    Dim spans As New List(Of VideoTimespan) From {New VideoTimespan(0, 1000000), New VideoTimespan(2000000, 3500000)}
+                    GetType(PlayListItem).GetProperty("MediaTimespans", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Item(0), spans)
+                    Return True
+                End Function}.Concat(_s.Convert()).ToArray())
+        Assert.Contains("width=160" & vbLf & "height=120", Probe(_s.OutFile("clip.mp4")))
+        Assert.InRange(Duration(_s.OutFile("clip.mp4")), 2.5 - 0.2, 2.5 + 0.2)
+    End Sub
+
+    <Fact>
     Public Sub ProfileFile_GivesTheConvertOptions()
         SysSetInfo.LoadSysSetInfo()
         ConverterManager.ConvertProFile = New ProfileManager()
