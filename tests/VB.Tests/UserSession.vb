@@ -63,14 +63,28 @@ Public Class UserSession
                         Dim text As String = form.Controls.Find("textBoxMessage", True)(0).Text
                         Messages.Add(text)
                         form.DialogResult = If(text.Contains("Open the folder"), DialogResult.No, If(text.Contains("stop all"), DialogResult.OK, DialogResult.Yes))
+                    ElseIf form.GetType().Name = "MessageBoxForm" AndAlso form.DialogResult = DialogResult.None Then
+                        ' A plain MessageBox, such as an error the program reports.
+                        busy = True
+                        Messages.Add(CStr(form.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(form)))
+                        form.DialogResult = DialogResult.OK
                     End If
                 Next
                 If Main Is Nothing Then Main = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
                 If Main Is Nothing OrElse ConverterManager.ConvertProFile.ProfileInfos_Display.Count = 0 Then Return
+                If Main IsNot Nothing AndAlso Main.IsDisposed Then
+                    ' Closed, but a modal loop took the quit message: this loop is ended here.
+                    Application.ExitThread()
+                    Return
+                End If
+                If DateTime.Now > deadline AndAlso failure Is Nothing Then
+                    failure = New TimeoutException(If(index < steps.Length, "Step " & index & " did not end.", "The program did not close.") & " Messages: " & String.Join(" | ", Messages))
+                    index = steps.Length
+                    closing = False
+                End If
                 Try
                     SysSetInfo.SysUserSetInfo.Options.OutPutPath = OutDir
-                    If index < steps.Length AndAlso DateTime.Now > deadline Then Throw New TimeoutException("Step " & index & " did not end.")
-                    If index < steps.Length AndAlso steps(index)() Then
+                    If index < steps.Length AndAlso failure Is Nothing AndAlso steps(index)() Then
                         index += 1
                         busy = True
                     End If
