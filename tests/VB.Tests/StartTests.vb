@@ -24,6 +24,9 @@ Public Class StartTests
         Dim timer As New Timer With {.Interval = 200}
         AddHandler timer.Tick,
             Sub()
+                ' Read before this tick closes the dialog: a Close posted in that same tick could
+                ' run in the dialog's modal loop, which would take the quit message.
+                Dim registerClosed As Boolean = registerShown
                 For Each form As Form In Application.OpenForms.Cast(Of Form).ToArray()
                     If TypeOf form Is Regist Then
                         registerShown = True
@@ -33,7 +36,7 @@ Public Class StartTests
                     End If
                 Next
                 Dim main As MainForm = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
-                If main IsNot Nothing AndAlso title Is Nothing AndAlso registerShown AndAlso ConverterManager.ConvertProFile.ProfileInfos_Display.Count > 0 Then
+                If main IsNot Nothing AndAlso title Is Nothing AndAlso registerClosed AndAlso ConverterManager.ConvertProFile.ProfileInfos_Display.Count > 0 Then
                     title = main.Controls.Find("TitleLab", True)(0).Text
                     ' Closed after this tick: the quit question is modal, and a tick does not come
                     ' again while one runs.

@@ -184,7 +184,7 @@ End Class
 ''' what ffprobe says of a file.
 ''' </summary>
 Public Module Media
-    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "vb-media")
+    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "vb-media-" & Process.GetCurrentProcess().Id)
 
     Public Function Video(ByVal name As String, ByVal seconds As Integer, Optional ByVal size As String = "320x240") As String
         Return Make(name, String.Format("-f lavfi -i testsrc=duration={0}:size={1}:rate=25 -f lavfi -i sine=duration={0} -preset ultrafast -pix_fmt yuv420p", seconds, size))
