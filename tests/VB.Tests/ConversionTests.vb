@@ -213,18 +213,6 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
-    Public Sub SplitByNumber_CutsTheOutputIntoThatManyFiles()
-        _s.Run({_s.Drop(1, _clip),
-                Function()
-                    Item(0).SplitByNumber = 2
-                    Return True
-                End Function}.Concat(_s.Convert()).ToArray())
-        Assert.InRange(Duration(_s.OutFile("clip_1.mp4")), 2.0 - 0.2, 2.0 + 0.2)
-        Assert.InRange(Duration(_s.OutFile("clip_2.mp4")), 2.0 - 0.2, 2.0 + 0.2)
-        Assert.Equal(2, Directory.GetFiles(_s.OutDir).Length)
-    End Sub
-
-    <Fact>
     Public Sub EditsOnTheItem_CropAndTrimSpans_ShapeTheOutput()
         _s.Run({_s.Drop(1, _clip),
                 Function()

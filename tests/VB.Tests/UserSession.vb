@@ -27,10 +27,11 @@ Public Class UserSession
         File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), ReleaseInfo.CompanyName, ReleaseInfo.ProductName, "VideoSetting.bin"))
         Directory.CreateDirectory(OutDir)
         ' One process runs the program many times here: what a run leaves in Shared members
-        ' (the earlier main window's handler, the merge flag, the player) is reset.
+        ' (the earlier main window's handler, the merge flag, the player, the recent profiles) is reset.
         GetType(ConverterManager).GetField("ConvertStateChangedEvent", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Nothing)
         ConverterManager.IsMergeFiles = False
         VideoPlay.Display()
+        SysSetInfo.SysUserSetInfo.RecentList?.Clear()
         AddHandler ConverterManager.ConvertStateChanged, Sub() If Not ConverterManager.IsConverting Then _runsEnded += 1
     End Sub
 
