@@ -36,6 +36,16 @@ Partial Public Class VideoEditForm
     End Sub
 
     ''' <summary>
+    ''' Stores the selected clip with its new watermark, which goes to the player with it.
+    ''' </summary>
+    Private Sub SaveWatermark(ByVal itm As MediaItem, ByVal info As WatermarkInfo)
+        itm.WaterMarkInfo = info
+        isWater = True
+        SaveConfigTemp(itm)
+        isWater = False
+    End Sub
+
+    ''' <summary>
     ''' Sets the field of the selected clip that tag names (the sending control's Tag).
     ''' </summary>
     Private Sub SaveConfigTempStr(ByVal tag As String, ByVal value As Object)
@@ -140,10 +150,7 @@ Partial Public Class VideoEditForm
         Dim info As WatermarkInfo = itm.WaterMarkInfo
         info.watermartType = CType(kind, Water_Type)
         info.m_changed_flag = WATERMARK_FLAG.WATERMARK_FLAG_CHANGE_ALL
-        itm.WaterMarkInfo = info
-        isWater = True
-        SaveConfigTemp(itm)
-        isWater = False
+        SaveWatermark(itm, info)
     End Sub
 
     ''' <summary>
@@ -207,10 +214,7 @@ Partial Public Class VideoEditForm
             info.watermartType = Water_Type.WATERMARK_TYPE_IMAGE
             info.waterImage = dialog.FileName
             info.m_changed_flag = WATERMARK_FLAG.WATERMARK_FLAG_CHANGE_IMAGE
-            itm.WaterMarkInfo = info
-            isWater = True
-            SaveConfigTemp(itm)
-            isWater = False
+            SaveWatermark(itm, info)
         End Using
     End Sub
 
@@ -231,10 +235,7 @@ Partial Public Class VideoEditForm
             info.fontInfo.fontColor = dialog.Color.ToArgb()
             info.m_changed_flag = WATERMARK_FLAG.WATERMARK_FLAG_CHANGE_IMAGE
         End Using
-        itm.WaterMarkInfo = info
-        isWater = True
-        SaveConfigTemp(itm)
-        isWater = False
+        SaveWatermark(itm, info)
     End Sub
 
     ''' <summary>

@@ -7,9 +7,6 @@ Namespace VideoConverter.Controls
 Public Class NewCheckButton
     Inherits CheckBox
 
-    Private _mouseOn As Boolean
-    Private _mouseDown As Boolean
-
     Public Sub New()
     End Sub
 
@@ -28,33 +25,13 @@ Public Class NewCheckButton
 
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         Dim states As Bitmap() = If(Checked, {YesBtnNormal, YesBtnMouseOn, YesBtnMouseDown, YesBtnDisabled}, {NoBtnNormal, NoBtnMouseOn, NoBtnMouseDown, NoBtnDisabled})
-        Dim image As Bitmap = ImageCheckPainter.Pick(states, Enabled, _mouseDown, _mouseOn)
+        Dim image As Bitmap = ImageCheckPainter.Pick(states, Me)
         If image Is Nothing Then
             MyBase.OnPaint(e)
         Else
             OnPaintBackground(e)
             ImageCheckPainter.Draw(Me, e.Graphics, image)
         End If
-    End Sub
-
-    Protected Overrides Sub OnMouseEnter(ByVal e As EventArgs)
-        _mouseOn = True
-        MyBase.OnMouseEnter(e)
-    End Sub
-
-    Protected Overrides Sub OnMouseLeave(ByVal e As EventArgs)
-        _mouseOn = False
-        MyBase.OnMouseLeave(e)
-    End Sub
-
-    Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
-        _mouseDown = True
-        MyBase.OnMouseDown(e)
-    End Sub
-
-    Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
-        _mouseDown = False
-        MyBase.OnMouseUp(e)
     End Sub
 End Class
 
@@ -66,11 +43,14 @@ Friend NotInheritable Class ImageCheckPainter
     End Sub
 
     ''' <summary>
-    ''' The image of states (normal, mouse-on, mouse-down, disabled) for the control's state,
-    ''' falling back to the normal one; Nothing when the set has no image.
+    ''' The image of states (normal, mouse-on, mouse-down, disabled) for the button's state,
+    ''' falling back to the normal one; Nothing when the set has no image. The button repaints as
+    ''' the mouse enters, leaves, presses and releases it.
     ''' </summary>
-    Friend Shared Function Pick(ByVal states As Bitmap(), ByVal enabled As Boolean, ByVal mouseDown As Boolean, ByVal mouseOn As Boolean) As Bitmap
-        Dim image As Bitmap = If(Not enabled, states(3), If(mouseDown, states(2), If(mouseOn, states(1), states(0))))
+    Friend Shared Function Pick(ByVal states As Bitmap(), ByVal button As ButtonBase) As Bitmap
+        Dim mouseOn As Boolean = button.ClientRectangle.Contains(button.PointToClient(Control.MousePosition))
+        Dim mouseDown As Boolean = mouseOn AndAlso Control.MouseButtons = MouseButtons.Left
+        Dim image As Bitmap = If(Not button.Enabled, states(3), If(mouseDown, states(2), If(mouseOn, states(1), states(0))))
         Return If(image, states(0))
     End Function
 

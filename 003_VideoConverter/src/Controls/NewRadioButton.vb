@@ -6,9 +6,6 @@ Namespace VideoConverter.Controls
 Public Class NewRadioButton
     Inherits RadioButton
 
-    Private _mouseOn As Boolean
-    Private _mouseDown As Boolean
-
     Public Property YesBtnNormal As Bitmap
     Public Property YesBtnMouseOn As Bitmap
     Public Property YesBtnMouseDown As Bitmap
@@ -20,33 +17,13 @@ Public Class NewRadioButton
 
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         Dim states As Bitmap() = If(Checked, {YesBtnNormal, YesBtnMouseOn, YesBtnMouseDown, YesBtnDisabled}, {NoBtnNormal, NoBtnMouseOn, NoBtnMouseDown, NoBtnDisabled})
-        Dim image As Bitmap = ImageCheckPainter.Pick(states, Enabled, _mouseDown, _mouseOn)
+        Dim image As Bitmap = ImageCheckPainter.Pick(states, Me)
         If image Is Nothing Then
             MyBase.OnPaint(e)
         Else
             OnPaintBackground(e)
             ImageCheckPainter.Draw(Me, e.Graphics, image)
         End If
-    End Sub
-
-    Protected Overrides Sub OnMouseEnter(ByVal e As EventArgs)
-        _mouseOn = True
-        MyBase.OnMouseEnter(e)
-    End Sub
-
-    Protected Overrides Sub OnMouseLeave(ByVal e As EventArgs)
-        _mouseOn = False
-        MyBase.OnMouseLeave(e)
-    End Sub
-
-    Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
-        _mouseDown = True
-        MyBase.OnMouseDown(e)
-    End Sub
-
-    Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
-        _mouseDown = False
-        MyBase.OnMouseUp(e)
     End Sub
 End Class
 End Namespace
