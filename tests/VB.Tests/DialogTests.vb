@@ -163,6 +163,7 @@ Public Class DialogTests
         Dim logo As String = Path.Combine(_s.OutDir, "..", "blue-" & Path.GetFileName(_s.OutDir) & ".png")
         Ffmpeg("-f lavfi -i color=c=blue:s=64x64 -frames:v 1 """ & logo & """")
         Dim edit As VideoEditForm = Nothing
+        Dim answered As Boolean = False
         _s.Run({_s.Drop(2, Media.Video("wm320.mp4", 3), Media.Video("wm160.mp4", 3, "160x120")),
                 Opening("EditBtn"),
                 OnDialog(Of VideoEditForm)(
@@ -175,12 +176,14 @@ Public Class DialogTests
                     End Sub),
                 _s.Act(Sub() Press(edit, "ImageWaterBtn")),
                 Function()
-                    ' Mono's file dialog: its file name box and Open button.
-                    Dim dialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Assembly Is GetType(Form).Assembly)
-                    If dialog Is Nothing Then Return False
+                    ' Mono's file dialog, wherever it is stacked: its file name box and Open
+                    ' button, pressed again until the dialog has closed.
+                    Dim dialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Assembly Is GetType(Form).Assembly AndAlso AllControls(f).OfType(Of Button)().Any(Function(b) b.Text = "Open"))
+                    If dialog Is Nothing Then Return answered
                     AllControls(dialog).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = logo
                     AllControls(dialog).OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
-                    Return True
+                    answered = True
+                    Return False
                 End Function,
                 OnDialog(Of VideoEditForm)(
                     Sub(form)
@@ -346,13 +349,15 @@ Public Class DialogTests
     Private Shared Function Drive(ByVal show As Func(Of DialogResult), ByVal ParamArray steps() As Func(Of Boolean)) As DialogResult
         Dim index As Integer = 0
         Dim failure As Exception = Nothing
+        Dim deadline As DateTime = DateTime.Now.AddMinutes(1)
         Using timer As New Timer With {.Interval = 100}
             AddHandler timer.Tick,
                 Sub()
                     Try
+                        If DateTime.Now > deadline Then Throw New TimeoutException("Step " & index & " did not end.")
                         If index < steps.Length AndAlso steps(index)() Then index += 1
                     Catch ex As Exception
-                        failure = ex
+                        If failure Is Nothing Then failure = ex
                         index = steps.Length
                         For Each form As Form In Application.OpenForms.Cast(Of Form)().ToArray()
                             form.DialogResult = DialogResult.Cancel

@@ -13,9 +13,10 @@ Public Module ProgramFolder
 
     ''' <summary>
     ''' Copies the program's shipped runtime data, which the build puts beside the test assembly,
-    ''' into the program folder, with the "lang" list folder that the build adds beside App.exe.
+    ''' into the program folder, in place of what an earlier test or run left there.
     ''' </summary>
     Public Sub InstallRuntimeData()
+        ClearRuntimeData()
         Dim source As String = Path.GetDirectoryName(GetType(ProgramFolder).Assembly.Location)
         For Each file As String In Directory.GetFiles(source, "*", SearchOption.AllDirectories)
             Dim relative As String = file.Substring(source.Length + 1)
@@ -24,10 +25,15 @@ Public Module ProgramFolder
                 IO.File.Copy(file, PathOf(relative), True)
             End If
         Next
-        Directory.CreateDirectory(PathOf("lang"))
-        For Each file As String In Directory.GetFiles(Path.Combine(source, "Lang"), "*.lan")
-            IO.File.Copy(file, PathOf("lang/" & Path.GetFileNameWithoutExtension(file) & ".Lan"), True)
-        Next
+    End Sub
+
+    ''' <summary>
+    ''' Removes the data folders and makes the empty "Lang" and "skins/Default", with "lang" and
+    ''' "skins/default" links to them: where both names exist as folders, MONO_IOMAP may write a
+    ''' file named under either into either one.
+    ''' </summary>
+    Public Sub ClearRuntimeData()
+        Process.Start(New ProcessStartInfo("sh", "-c 'rm -rf skins profile Lang lang && mkdir -p Lang skins/Default && ln -s Lang lang && ln -s Default skins/default'") With {.WorkingDirectory = Dir, .UseShellExecute = False}).WaitForExit()
     End Sub
 
     Public Function PathOf(ByVal relative As String) As String

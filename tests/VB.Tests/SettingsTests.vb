@@ -2,12 +2,9 @@ Public Class SettingsTests
     Private ReadOnly _settingsFile As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), ReleaseInfo.CompanyName, ReleaseInfo.ProductName, "VideoSetting.bin")
 
     Public Sub New()
-        Directory.CreateDirectory(PathOf("skins/Default"))
-        ' The list is read from "lang" and each file opened from "Lang".
-        For Each folder As String In {"lang", "Lang"}
-            Directory.CreateDirectory(PathOf(folder))
-            File.WriteAllLines(PathOf(folder & "/Tester.Lan"), {"LangName=Tester Language", "SkinName_Default=Tester Skin"})
-        Next
+        ClearRuntimeData()
+        ' The list is read from "lang" and each file opened from "Lang", one folder here.
+        File.WriteAllLines(PathOf("Lang/Tester.Lan"), {"LangName=Tester Language", "SkinName_Default=Tester Skin"})
         File.Delete(_settingsFile)
     End Sub
 

@@ -3,9 +3,9 @@ Imports VideoConverter.Controls
 Imports VideoConverter.Convercer
 
 ''' <summary>
-''' The start of the VB program, run as Sub Main runs it, with a timer standing in for the user:
-''' it dismisses the register dialog, reads the main window once the profiles are in, closes it
-''' and answers Yes to the quit question.
+''' The start of the VB program, run as Sub Main runs it, with a user session that dismisses the
+''' register dialog, reads the main window once the profiles are in, closes it and answers Yes to
+''' the quit question.
 ''' </summary>
 Public Class StartTests
     Private ReadOnly _settingsFile As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), ReleaseInfo.CompanyName, ReleaseInfo.ProductName, "VideoSetting.bin")
@@ -19,35 +19,15 @@ Public Class StartTests
 
     <Fact>
     Public Sub Main_OpensMainFormUnregistered_WithTheProfileGroups_AndSavesOnClose()
-        Dim registerShown As Boolean = False
+        Dim session As New UserSession()
         Dim title As String = Nothing
-        Dim timer As New Timer With {.Interval = 200}
-        AddHandler timer.Tick,
-            Sub()
-                ' Read before this tick closes the dialog: a Close posted in that same tick could
-                ' run in the dialog's modal loop, which would take the quit message.
-                Dim registerClosed As Boolean = registerShown
-                For Each form As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                    If TypeOf form Is Regist Then
-                        registerShown = True
-                        form.Close()
-                    ElseIf TypeOf form Is ShowMessage Then
-                        form.DialogResult = DialogResult.Yes
-                    End If
-                Next
-                Dim main As MainForm = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
-                If main IsNot Nothing AndAlso title Is Nothing AndAlso registerClosed AndAlso ConverterManager.ConvertProFile.ProfileInfos_Display.Count > 0 Then
-                    title = main.Controls.Find("TitleLab", True)(0).Text
-                    ' Closed after this tick: the quit question is modal, and a tick does not come
-                    ' again while one runs.
-                    main.BeginInvoke(New Action(AddressOf main.Close))
-                End If
-            End Sub
-        timer.Start()
-        Program.Main()
-        timer.Stop()
+        session.Run(Function()
+                        If Not session.RegisterShown Then Return False
+                        title = session.Main.Controls.Find("TitleLab", True)(0).Text
+                        Return True
+                    End Function)
 
-        Assert.True(registerShown)
+        Assert.True(session.RegisterShown)
         Assert.Equal(1, SysSetInfo.SysUserSetInfo.IsRegist)
         Assert.Equal("Drabeto Total Video Converter - Unregistered", title)
         Dim profiles As ProFile.Controls.ProfileManager = ConverterManager.ConvertProFile

@@ -11,7 +11,9 @@ Imports VideoConverter.ProFile.Controls
 ''' message boxes (No to opening the output folder, OK or Yes to the rest; their texts go to
 ''' Messages) and runs the test's steps in turn on the UI thread, each once the one before returned
 ''' True. A tick does not come again while one runs, so what opens a modal dialog goes through Act.
-''' After the last step, a failed one or two minutes, the program is closed and Run reports.
+''' After the last step, a failed one or two minutes, the program is closed and Run reports; past
+''' two minutes every open dialog is closed first, from the tick or, where a step hangs in one,
+''' from a watchdog thread.
 ''' </summary>
 Public Class UserSession
     Public ReadOnly Messages As New List(Of String)
@@ -19,6 +21,7 @@ Public Class UserSession
     ''' <summary>The states each list item went through, once Convert or Start watched it.</summary>
     Public ReadOnly States As New Dictionary(Of PlayListItem, List(Of ConvertStates))
     Public Main As MainForm
+    Public RegisterShown As Boolean
     Private _runsEnded As Integer
 
     Public Sub New()
@@ -52,12 +55,19 @@ Public Class UserSession
         Dim failure As Exception = Nothing
         Dim deadline As DateTime = DateTime.Now.AddMinutes(2)
         Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
+        Dim tick As Action =
             Sub()
                 Dim busy As Boolean = False
+                Dim late As Boolean = DateTime.Now > deadline
+                If late AndAlso failure Is Nothing Then
+                    failure = New TimeoutException(If(index < steps.Length, "Step " & index & " did not end.", "The program did not close.") & " Open: " & String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType().Name)) & ". Messages: " & String.Join(" | ", Messages))
+                    index = steps.Length
+                    closing = False
+                End If
                 For Each form As Form In Application.OpenForms.Cast(Of Form).ToArray()
                     If TypeOf form Is Regist Then
                         busy = True
+                        RegisterShown = True
                         form.Close()
                     ElseIf TypeOf form Is ShowMessage AndAlso form.Visible AndAlso form.DialogResult = DialogResult.None Then
                         busy = True
@@ -69,19 +79,18 @@ Public Class UserSession
                         busy = True
                         Messages.Add(CStr(form.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(form)))
                         form.DialogResult = DialogResult.OK
+                    ElseIf late AndAlso form IsNot Main Then
+                        busy = True
+                        If form.Modal Then form.DialogResult = DialogResult.Cancel Else form.Close()
                     End If
                 Next
                 If Main Is Nothing Then Main = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
-                If Main Is Nothing OrElse ConverterManager.ConvertProFile.ProfileInfos_Display.Count = 0 Then Return
-                If Main IsNot Nothing AndAlso Main.IsDisposed Then
-                    ' Closed, but a modal loop took the quit message: this loop is ended here.
+                If (Main Is Nothing OrElse ConverterManager.ConvertProFile.ProfileInfos_Display.Count = 0) AndAlso Not late Then Return
+                If Main Is Nothing OrElse Main.IsDisposed OrElse DateTime.Now > deadline.AddSeconds(30) Then
+                    ' Closed, but a modal loop took the quit message, or past any bound: this loop
+                    ' is ended here.
                     Application.ExitThread()
                     Return
-                End If
-                If DateTime.Now > deadline AndAlso failure Is Nothing Then
-                    failure = New TimeoutException(If(index < steps.Length, "Step " & index & " did not end.", "The program did not close.") & " Messages: " & String.Join(" | ", Messages))
-                    index = steps.Length
-                    closing = False
                 End If
                 Try
                     SysSetInfo.SysUserSetInfo.Options.OutPutPath = OutDir
@@ -98,16 +107,25 @@ Public Class UserSession
                 ' loop ends, and that loop would take the quit message that ends Application.Run.
                 busy = busy OrElse Application.OpenForms.Cast(Of Form).Any(Function(f) f IsNot Main)
                 quietTicks = If(busy, 0, quietTicks + 1)
-                If index = steps.Length AndAlso Not closing AndAlso quietTicks >= 3 Then
+                If index >= steps.Length AndAlso Not closing AndAlso quietTicks >= 3 Then
                     closing = True
                     Main.BeginInvoke(New Action(Sub()
                                                     If Application.OpenForms.Cast(Of Form).All(Function(f) f Is Main) Then Main.Close() Else closing = False
                                                 End Sub))
                 End If
             End Sub
+        AddHandler timer.Tick, Sub() tick()
+        ' A step that waits in a modal loop stops the ticks: past the bound the watchdog posts them.
+        Dim watchdog As New Threading.Timer(Sub()
+                                                Try
+                                                    If DateTime.Now > deadline Then Main?.BeginInvoke(tick)
+                                                Catch ex As InvalidOperationException
+                                                End Try
+                                            End Sub, Nothing, 1000, 1000)
         timer.Start()
         Program.Main()
         timer.Stop()
+        watchdog.Dispose()
         If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
 
