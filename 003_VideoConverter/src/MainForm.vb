@@ -677,8 +677,9 @@ Partial Public Class MainForm
     End Sub
     Private Sub OpenPathBtn_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OpenOutPathBtn.Click
         If Not String.IsNullOrEmpty(AppInfo.SysSetInfo.SysUserSetInfo.Options.OutPutPath) Then
-            ' The path is quoted so a folder with spaces reaches explorer as one argument.
-            Process.Start("explorer.exe", """" & AppInfo.SysSetInfo.SysUserSetInfo.Options.OutPutPath & """")
+            ' The path is quoted so a folder with spaces reaches explorer as one argument; its
+            ' closing "\" would escape the closing quote.
+            Process.Start("explorer.exe", """" & AppInfo.SysSetInfo.SysUserSetInfo.Options.OutPutPath.TrimEnd("\"c) & """")
         End If
     End Sub
     Private Sub OpenPicBtn_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OpenPicBtn.Click

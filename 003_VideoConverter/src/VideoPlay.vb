@@ -78,6 +78,12 @@ Public Class VideoPlay
                 ImgReName = SavePicPath & "\00000" & "." & SysSetInfo.SysUserSetInfo.Options.PicFormat
             End If
 
+            Dim buffer As IntPtr, width, height, stride, format As Integer
+            FuncDLL.ClipPicture(buffer, width, height, stride, format)
+            Using picture As New Bitmap(width, height, stride, CType(format, Imaging.PixelFormat), buffer)
+                Dim kind As String = SysSetInfo.SysUserSetInfo.Options.PicFormat.ToLower
+                picture.Save(ImgReName.Replace("\"c, IO.Path.DirectorySeparatorChar), If(kind = "png", Imaging.ImageFormat.Png, If(kind = "bmp", Imaging.ImageFormat.Bmp, Imaging.ImageFormat.Jpeg)))
+            End Using
             Return True
 
         Catch

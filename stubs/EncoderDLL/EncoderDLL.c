@@ -130,6 +130,15 @@ static int64_t now_us(void)
     return t.tv_sec * 1000000LL + t.tv_nsec / 1000;
 }
 
+/* Kept loaded: Mono unloads its native libraries at exit, while a player or conversion thread
+   may still run in this one. */
+__attribute__((constructor)) static void stay_loaded(void)
+{
+    Dl_info me;
+    if (dladdr((void *)stay_loaded, &me) && me.dli_fname)
+        dlopen(me.dli_fname, RTLD_NOW | RTLD_NODELETE);
+}
+
 /* PostMessage of the user32 replacement, found beside this library. */
 static void post(void *hwnd, int msg, intptr_t wparam, intptr_t lparam)
 {
@@ -367,6 +376,8 @@ static unsigned render_gen;
 static int64_t play_pos, play_start, play_duration;
 static void *msg_hwnd;
 static int crop_x, crop_y, crop_w, crop_h;
+static MediaItem *play_items; /* what plays, for the snapshot */
+static int play_count;
 
 static int64_t play_position(void)
 {
@@ -786,6 +797,10 @@ int VideoConverter_Render(const MediaItem *items, void *hParent, int width, int 
         return E_BUSY;
     }
     mode = RENDERING;
+    free(play_items);
+    play_items = malloc(count * sizeof *play_items);
+    memcpy(play_items, items, count * sizeof *play_items);
+    play_count = count;
     play_duration = total;
     play_pos = 0;
     play_start = now_us();
@@ -847,4 +862,48 @@ void VideoConverter_SetMsgHWND(void *hwnd)
     pthread_mutex_lock(&lock);
     msg_hwnd = hwnd;
     pthread_mutex_unlock(&lock);
+}
+
+/* The frame at the player's position, from ffmpeg, as 32-bit BGRX rows (System.Drawing's
+   Format32bppRgb) in a buffer kept until the next call; a null buffer when there is none. */
+int VideoConverter_GetCurrentBitmap(void **buffer, int *width, int *height, int *stride, int *format)
+{
+    static uint8_t *picture;
+    args_t a = {0};
+    char *file = NULL;
+    int fd, w = 0, h = 0;
+    size_t size = 0, got = 0;
+    ssize_t n;
+    pthread_mutex_lock(&lock);
+    if (mode == RENDERING && play_items) {
+        int64_t at = play_position();
+        int i = 0;
+        for (; i < play_count - 1 && at >= play_items[i].MediaEndPos - play_items[i].MediaStartPos; i++)
+            at -= play_items[i].MediaEndPos - play_items[i].MediaStartPos;
+        w = play_items[i].Info.m_Width, h = play_items[i].Info.m_Height;
+        file = utf8(play_items[i].FileName, MAX_PATH);
+        arg(&a, "ffmpeg"), arg(&a, "-v"), arg(&a, "error"), arg(&a, "-ss");
+        arg(&a, "%.6f", (play_items[i].MediaStartPos + at) / 1e6), arg(&a, "-i"), arg(&a, "%s", file);
+        arg(&a, "-frames:v"), arg(&a, "1"), arg(&a, "-f"), arg(&a, "rawvideo"), arg(&a, "-pix_fmt"), arg(&a, "bgra"), arg(&a, "-");
+    }
+    pthread_mutex_unlock(&lock);
+    free(picture);
+    picture = NULL;
+    if (w > 0 && h > 0) {
+        pid_t pid = spawn(a.v, &fd);
+        size = (size_t)w * h * 4;
+        picture = malloc(size);
+        while (pid > 0 && got < size && (n = read(fd, picture + got, size - got)) > 0)
+            got += n;
+        if (pid > 0)
+            close(fd), wait_exit(pid);
+        if (got < size)
+            free(picture), picture = NULL;
+    }
+    free_args(&a);
+    free(file);
+    *buffer = picture;
+    *width = picture ? w : 0, *height = picture ? h : 0, *stride = w * 4;
+    *format = 0x22009; /* PixelFormat.Format32bppRgb */
+    return picture ? E_OK : E_FAIL;
 }

@@ -196,6 +196,39 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
+    Public Sub Snapshots_WhileAClipPlays_AreItsFramesNumberedInThePictureFolder()
+        Dim pictures As String = _s.OutFile("Picture")
+        _s.Run(_s.Drop(1, _clip),
+               Function()
+                   Click(Find(Of Control)(_s.Main, "PlayBtn"))
+                   Return True
+               End Function,
+               Function()
+                   Click(Find(Of Control)(_s.Main, "CaptureBtn"))
+                   Click(Find(Of Control)(_s.Main, "CaptureBtn"))
+                   Return True
+               End Function)
+        Assert.Equal({"00000.jpg", "00001.jpg"}, Directory.GetFiles(pictures).Select(AddressOf Path.GetFileName).OrderBy(Function(name) name).ToArray())
+        For Each picture As String In Directory.GetFiles(pictures)
+            Using image As Image = Image.FromFile(picture)
+                Assert.Equal(New Size(320, 240), image.Size)
+            End Using
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub OpenButton_ShowsTheOutputFolder_EvenTheDefaultOneEndingInASeparator()
+        Dim shown As String = Recorder("explorer.exe")
+        _s.Run(Function()
+                   SysSetInfo.SysUserSetInfo.Options.OutPutPath = _s.OutDir & "\"
+                   Click(Find(Of Control)(_s.Main, "OpenOutPathBtn"))
+                   Return True
+               End Function,
+               Function() File.Exists(shown))
+        Assert.Equal(_s.OutDir, File.ReadAllText(shown).Trim())
+    End Sub
+
+    <Fact>
     Public Sub DeleteMoveRename_ShapeTheList_AndTheOutputNames()
         _s.Run({_s.Drop(3, _clip, _tone, Media.Video("third.mp4", 2)),
                 Function()

@@ -271,12 +271,7 @@ Public Class DialogTests
         SysSetInfo.LoadSysSetInfo()
         RegistInfo.CheckRegister()
         Dim messages As New List(Of String)
-        ' A browser on PATH that writes down the address it is given.
-        Dim browser As String = Path.Combine(Path.GetTempPath(), "vb-browser-" & Process.GetCurrentProcess().Id)
-        Directory.CreateDirectory(browser)
-        File.WriteAllText(Path.Combine(browser, "iexplore.exe"), "#!/bin/sh" & vbLf & "echo ""$*"" > """ & browser & "/address""" & vbLf)
-        Process.Start("chmod", "+x """ & Path.Combine(browser, "iexplore.exe") & """").WaitForExit()
-        Environment.SetEnvironmentVariable("PATH", browser & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Dim address As String = Recorder("iexplore.exe")
         Using register As New Regist()
             Dim result As DialogResult = Drive(
                 AddressOf register.ShowDialog,
@@ -300,12 +295,12 @@ Public Class DialogTests
                     Return True
                 End Function,
                 Function()
-                    If Not File.Exists(Path.Combine(browser, "address")) Then Return False
+                    If Not File.Exists(address) Then Return False
                     Press(register, "FreeTrail_Btn")
                     Return True
                 End Function)
             Dim url As String = BuyInfo.getBuyNowUrl(ReleaseInfo.IsRegnow)
-            Assert.StartsWith(url.Substring(0, url.Length - 18), File.ReadAllText(Path.Combine(browser, "address")))
+            Assert.StartsWith(url.Substring(0, url.Length - 18), File.ReadAllText(address))
             Assert.Equal({"Register failure."}, messages)
             Assert.NotEqual(DialogResult.OK, result)
             Assert.Equal(1, SysSetInfo.SysUserSetInfo.IsRegist)

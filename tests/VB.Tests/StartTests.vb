@@ -35,6 +35,8 @@ Public Class StartTests
         Assert.Equal({"AVI Video", "MP4 Video"}, profiles.GetProfileInfos(1).Select(Function(p) p.DisplayName).OrderBy(Function(n) n).ToArray())
         Assert.Equal("mp4", profiles.GetProfileInfo(ReleaseInfo.DefaultProfileID).ExtName)
         Assert.True(File.Exists(_settingsFile))
+        ' Left to Mono's finalizers at exit, its double buffers would be freed on their thread.
+        Assert.True(DirectCast(GetType(ProFile.Controls.ProfileManager).GetField("_profileTool", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(profiles), Control).IsDisposed)
     End Sub
 
     <Fact>

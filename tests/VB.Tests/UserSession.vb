@@ -6,8 +6,8 @@ Imports VideoConverter.CustContrls
 Imports VideoConverter.ProFile.Controls
 
 ''' <summary>
-''' Runs the VB program as Sub Main runs it, unregistered, with its output folder in the temp
-''' folder and a timer standing in for the user. Each tick closes the register dialog, answers
+''' Runs the VB program as Sub Main runs it, unregistered, with its output and snapshot folders
+''' in the temp folder and a timer standing in for the user. Each tick closes the register dialog, answers
 ''' message boxes (No to opening the output folder, OK or Yes to the rest; their texts go to
 ''' Messages) and runs the test's steps in turn on the UI thread, each once the one before returned
 ''' True. A tick does not come again while one runs, so what opens a modal dialog goes through Act.
@@ -94,6 +94,7 @@ Public Class UserSession
                 End If
                 Try
                     SysSetInfo.SysUserSetInfo.Options.OutPutPath = OutDir
+                    SysSetInfo.SysUserSetInfo.Options.SnapShotDir = OutFile("Picture")
                     If index < steps.Length AndAlso failure Is Nothing AndAlso steps(index)() Then
                         index += 1
                         busy = True
@@ -195,6 +196,19 @@ Public Class UserSession
 
     Public Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
         Return DirectCast(parent.Controls.Find(name, True)(0), T)
+    End Function
+
+    ''' <summary>
+    ''' Puts a program of that name first on PATH that writes down what it is given, and returns
+    ''' the file it writes to.
+    ''' </summary>
+    Public Shared Function Recorder(ByVal program As String) As String
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "vb-recorder-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        File.WriteAllText(Path.Combine(folder, program), "#!/bin/sh" & vbLf & "echo ""$*"" > """ & folder & "/given""" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(folder, program) & """").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", folder & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Return Path.Combine(folder, "given")
     End Function
 End Class
 

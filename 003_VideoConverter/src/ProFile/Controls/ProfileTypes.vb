@@ -84,6 +84,9 @@ Public Class ProfileToolStrip
         Dim host As New ToolStripControlHost(box) With {.AutoSize = False, .ControlAlign = ContentAlignment.TopLeft, .Margin = Padding.Empty, .Padding = Padding.Empty, .Size = box.Size}
         AddHandler box.SizeChanged, Sub() host.Size = box.Size
         Items.Add(host)
+        ' Disposed on the UI thread when the program ends: Mono's finalizers free the double
+        ' buffers of a box left undisposed on another thread, which fails at exit.
+        AddHandler Application.ApplicationExit, Sub() Dispose()
     End Sub
 End Class
 End Namespace
