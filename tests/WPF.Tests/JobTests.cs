@@ -7,6 +7,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Reflection;
+using System.Threading;
 using System.Threading.Tasks;
 using System.Windows;
 using Newtonsoft.Json.Linq;
@@ -52,6 +53,43 @@ namespace WPF.Tests
             return model.ConvertState;
         }
 
+        /// <summary>A view model's own private step, as its command reaches it.</summary>
+        private static object Call(object viewModel, Type type, string name, params object[] args) =>
+            type.GetMethod(name, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(viewModel, args);
+
+        /// <summary>
+        /// The UI thread's context, for an async void command run from it: what the command throws
+        /// there, which would end the program, is kept.
+        /// </summary>
+        private sealed class UiContext : SynchronizationContext
+        {
+            public Exception Thrown;
+
+            public override void Post(SendOrPostCallback callback, object state) =>
+                ThreadPool.QueueUserWorkItem(_ => { try { callback(state); } catch (Exception e) { Thrown = e; } });
+
+            public static UiContext Run(Action command)
+            {
+                var ui = new UiContext();
+                SynchronizationContext test = Current;
+                SetSynchronizationContext(ui);
+                try { command(); } finally { SetSynchronizationContext(test); }
+                return ui;
+            }
+        }
+
+        /// <summary>The format picker's choice (FormatSettingView): a category, a format, one of its qualities as shown.</summary>
+        private static MediaFormatItem Picked(MediaType type, FormatCategory category, string format, string shown)
+        {
+            var picker = new FormatSettingViewModel { MediaType = type };
+            picker.Loaded(null, null);
+            picker.SelectCategoryItem = category;
+            picker.CateGorySelectionChangedCommand.Execute(null);
+            picker.SelectFileTypeIndex = picker.Formats.ToList().FindIndex(f => f.Foramt == format);
+            picker.FormatDetailSelectionChangedCommand.Execute(picker.Formats[picker.SelectFileTypeIndex].FormatDetailInfos.Single(d => d.ForamtDesc == shown));
+            return picker.FormatItem;
+        }
+
         [Fact]
         public void VideoConvert_WritesTheChosenFormatAndSizeWithTheWatermark()
         {
@@ -75,6 +113,29 @@ namespace WPF.Tests
             Assert.InRange(progress[progress.Count - 1].TotalSeconds, 1.5, 2.2);
         }
 
+        /// <summary>
+        /// VideoConvertViewModel's own steps for a row: the picker's audio choice set on it
+        /// (SetMediaFormatItem, as FormatSetting does), then VideoConvert, which StartVideoConvert
+        /// awaits.
+        /// </summary>
+        [Fact]
+        public async Task VideoConvert_ToTheAudioFormatPicked()
+        {
+            MediaFileModel model = Loaded(Video(2), "MP4", "320x240");
+            model.ClipInfo = null;
+            model.OutFileName = "to-mp3";
+            var viewModel = new VideoConvertViewModel();
+            Call(viewModel, typeof(VideoConvertViewModel), "SetMediaFormatItem", model, Picked(MediaType.Video, FormatCategory.Audio, "MP3", "320Kbps"));
+
+            await (Task)Call(viewModel, typeof(VideoConvertViewModel), "VideoConvert", model);
+
+            Assert.Equal(ConvertState.ConvertCompleted, model.ConvertState);
+            var probe = Probe(model.TransFileExportPath);
+            Assert.Equal("mp3", (string)probe["format"]["format_name"]);
+            Assert.Null(Stream(probe, "video"));
+            Assert.InRange((int)Stream(probe, "audio")["bit_rate"], 310000, 330000);
+        }
+
         [Fact]
         public void AudioConvert_TrialKeepsTwoThirdsOfALongFile()
         {
@@ -88,6 +149,32 @@ namespace WPF.Tests
             Assert.Equal("mp3", (string)probe["format"]["format_name"]);
             Assert.InRange(Duration(probe), 7.8, 8.3);
             Assert.InRange((int)Stream(probe, "audio")["bit_rate"], 120000, 136000);
+        }
+
+        /// <summary>
+        /// AudioConverViewModel.TransAll (convert all) on files as its list loads them
+        /// (AddFileAsync): one that ffprobe can't read fails, the others convert.
+        /// </summary>
+        [Fact]
+        public async Task AudioConvert_AnUnreadableFileFailsAndTheOtherConverts()
+        {
+            string good = Input("good.wav", "-f lavfi -i sine=d=2"), junk = Path.Combine(Root, "in", "junk.mp3");
+            File.WriteAllText(junk, "no sound");
+            FirstStart();
+            var viewModel = new AudioConverViewModel();
+            await (Task)Call(viewModel, typeof(BaseConverViewModel), "AddFileAsync", (object)new[] { junk, good });
+            MediaFileModel junkRow = viewModel.MediaFiles[0], goodRow = viewModel.MediaFiles[1];
+
+            UiContext ui = UiContext.Run(viewModel.TransAll);
+            for (int wait = 0; wait < 300 && ui.Thrown == null; wait++)
+                await Task.Delay(100);
+
+            // Mono has no WPF: the run stops at its end dialog, once every row is done.
+            Assert.IsType<TypeLoadException>(ui.Thrown);
+            Assert.Contains("System.Windows.Application", ui.Thrown.Message);
+            Assert.Equal(ConvertState.ConvertFail, junkRow.ConvertState);
+            Assert.Equal(ConvertState.ConvertCompleted, goodRow.ConvertState);
+            Assert.InRange(Duration(Probe(goodRow.TransFileExportPath)), 1.9, 2.1);
         }
 
         [Fact]
@@ -124,7 +211,7 @@ namespace WPF.Tests
         }
 
         [Fact]
-        public async Task PictureConvert_KeepsThePicturesSizeOnAutoAndTakesAChosenOne()
+        public async Task PictureConvert_WritesTheShownFormat_KeepsThePicturesSizeOnAutoOrTakesAChosenOne()
         {
             string source = Input("picture.png", "-f lavfi -i testsrc=s=320x240 -frames:v 1");
             // rows as BaseConverViewModel.AddFile loads a picture: its size as height*width
@@ -140,7 +227,7 @@ namespace WPF.Tests
             MediaFileModel auto = Row("auto"), chosen = Row("chosen");
             viewModel.MediaFiles.Add(auto);
             viewModel.MediaFiles.Add(chosen);
-            viewModel.SuffixPicEnum = SuffixPicEnum.JPG;
+            Assert.Equal(SuffixPicEnum.JPG, viewModel.SuffixPicEnum); // the format box shows JPG
             JToken Picture(MediaFileModel row) => Stream(Probe(row.TransFileExportPath), "video");
 
             await viewModel.StartPicToFile(auto);
@@ -202,51 +289,76 @@ namespace WPF.Tests
             Assert.InRange(Duration(probe), 1.8, 2.3);
         }
 
+        /// <summary>A row as VideoMergeViewModel.AddFile loads it.</summary>
+        private static async Task<MediaFileModel> MergeRow(string path)
+        {
+            VideoInfo info = await FFmpegUtil.GetVideoInfo(path);
+            return new MediaFileModel
+            {
+                FilePath = path,
+                FileName = Path.GetFileName(path),
+                MediaFormatItem = new MediaFormatItem { Foramt = Path.GetExtension(path).TrimStart('.'), BitRate = info.BitRate, SoundQuality = info.Resolution },
+                Resolution = info.Resolution,
+                BitRate = info.BitRate,
+                Duration = info.Duration,
+                VideoBitRate = info.VideoBitRate,
+                IsChecked = true,
+            };
+        }
+
+        /// <summary>The merge command as the merge screen runs it, with the picker's 360P MP4 (SetAllOutFormat), to its end.</summary>
+        private static async Task Merge(VideoMergeViewModel viewModel)
+        {
+            viewModel.OutMediaFormat = Picked(MediaType.Video, FormatCategory.Video, "MP4", "360P");
+            await Task.Run(() => viewModel.AllStartVideoMergeCommand.Execute(null));
+            for (int wait = 0; wait < 600 && !viewModel.IsCanMerge; wait++)
+                await Task.Delay(100);
+        }
+
         /// <summary>
-        /// VideoMergeViewModel's merge command as the merge screen runs it, with an output size
-        /// taken from the format picker's data: one trial use, the checked rows joined in list
-        /// order and fitted into the chosen frame.
+        /// VideoMergeViewModel's merge: one trial use, the checked rows joined in list order and
+        /// fitted into the picked frame.
         /// </summary>
         [Fact]
         public async Task VideoMerge_JoinsTheRowsInListOrderIntoThePickedSize()
         {
             string small = Input("small.mp4", "-f lavfi -i testsrc=d=1:s=160x120:r=25 -f lavfi -i sine=d=1 -c:v mpeg4 -c:a aac");
-            var viewModel = new VideoMergeViewModel();
+            FirstStart();
+            var viewModel = new VideoMergeViewModel { TargetOutFileName = "merge" };
             foreach (string path in new[] { Video(2), small })
-            {
-                // a row as VideoMergeViewModel.AddFile loads it
-                VideoInfo info = await FFmpegUtil.GetVideoInfo(path);
-                viewModel.MediaFiles.Add(new MediaFileModel
-                {
-                    FilePath = path,
-                    FileName = "merge.mp4",
-                    MediaFormatItem = new MediaFormatItem { Foramt = "mp4", BitRate = info.BitRate, SoundQuality = info.Resolution },
-                    Resolution = info.Resolution,
-                    BitRate = info.BitRate,
-                    Duration = info.Duration,
-                    VideoBitRate = info.VideoBitRate,
-                    IsChecked = true,
-                });
-            }
-            // SetAllOutFormat keeps the picker's choice (FormatSettingView) as OutMediaFormat
-            var picker = new FormatSettingViewModel { MediaType = MediaType.Video };
-            picker.Loaded(null, null);
-            picker.FormatDetailSelectionChangedCommand.Execute(picker.Formats[0].FormatDetailInfos.Single(d => d.ForamtDesc == "360P"));
-            viewModel.OutMediaFormat = picker.FormatItem;
-            int uses = ValueBase.UseThe;
-            Assert.True(uses < 3);
+                viewModel.MediaFiles.Add(await MergeRow(path));
             string outPath = FileFomatHelper.DuplicateNameVerify(Path.Combine(Out, "merge"), ".mp4");
 
-            await Task.Run(() => viewModel.AllStartVideoMergeCommand.Execute(null));
-            for (int wait = 0; wait < 600 && !viewModel.IsCanMerge; wait++)
-                await Task.Delay(100);
+            await Merge(viewModel);
 
-            Assert.Equal(uses + 1, ValueBase.UseThe);
+            Assert.Equal(1, ValueBase.UseThe);
             var probe = Probe(outPath);
             Assert.InRange(Duration(probe), 2.8, 3.3);
             Assert.Equal(640, (int)Stream(probe, "video")["width"]);
             Assert.Equal(360, (int)Stream(probe, "video")["height"]);
             Assert.NotNull(Stream(probe, "audio"));
+        }
+
+        /// <summary>
+        /// An unchecked row is left out of the inputs and of the graph, which numbers the inputs
+        /// given; MKV files, whose audio streams name no bit rate, join with their sound.
+        /// </summary>
+        [Fact]
+        public async Task VideoMerge_JoinsOnlyTheCheckedRows_MkvWithItsSound()
+        {
+            string Mkv(string name, int seconds) => Input(name, $"-f lavfi -i testsrc=d={seconds}:s=320x240:r=25 -f lavfi -i sine=d={seconds} -c:v mpeg4 -c:a aac");
+            FirstStart();
+            var viewModel = new VideoMergeViewModel();
+            foreach (string path in new[] { Mkv("first.mkv", 1), Mkv("unchecked.mkv", 3), Mkv("last.mkv", 2) })
+                viewModel.MediaFiles.Add(await MergeRow(path));
+            viewModel.MediaFiles[1].IsChecked = false;
+            string outPath = FileFomatHelper.DuplicateNameVerify(Path.Combine(Out, "first"), ".mp4");
+
+            await Merge(viewModel);
+
+            var probe = Probe(outPath);
+            Assert.InRange(Duration(probe), 2.8, 3.3);
+            Assert.InRange(double.Parse((string)Stream(probe, "audio")["duration"], System.Globalization.CultureInfo.InvariantCulture), 2.8, 3.3);
         }
 
         [Fact]

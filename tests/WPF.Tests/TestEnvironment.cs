@@ -43,6 +43,16 @@ namespace WPF.Tests
             ValueBase.SetOutputFolder(Out);
         }
 
+        /// <summary>
+        /// A first start's settings, the trial's three uses unspent, for a job that spends them
+        /// (the account stand-in is never VIP), whatever ran before.
+        /// </summary>
+        public static void FirstStart()
+        {
+            File.Delete(ValueBase.settingPath);
+            Prepare();
+        }
+
         private static readonly Dictionary<string, string> inputs = new Dictionary<string, string>();
 
         /// <summary>A file made once by ffmpeg from lavfi sources, e.g. Input("a.wav", "-f lavfi -i sine=d=2").</summary>

@@ -1,7 +1,7 @@
 /*
  * Feeds audio files dropped onto the list or the empty-state grid into the view model's AddFile.
  * Drops arrive through an ElevatedFileDroper hooked to the main window's handle. The hook is added
- * once that handle exists, and it is removed or re-added as this view hides or shows. The drop
+ * while this view is shown, once that handle exists, and removed as it hides. The drop
  * point, in device pixels, is divided by the window's DPI scale and hit-tested against the two
  * targets; only a hit there leads to filtering the paths by extension.
  */
@@ -79,7 +79,6 @@ public partial class AudioConvertView
             // M22 is the vertical DPI factor: 1.5 at 144 DPI, so a drop at device pixels (300,
             // 450) becomes (200, 300).
             scale = droper.HwndSource.CompositionTarget.TransformToDevice.M22;
-            droper.AddHook();
         };
         IsVisibleChanged += (_, e) =>
         {
@@ -133,7 +132,7 @@ public partial class AudioConvertView
                     // Keeps paths whose extension, without its dot, is in the audio list, and
                     // hands the array to the view model even when nothing matched.
                     var files = droper.DropFilePaths.Where(x =>
-                        FileFomatHelper.AudioFormats.Contains(Path.GetExtension(x).TrimStart('.'))).ToArray();
+                        FileFomatHelper.AudioFormats.Contains(Path.GetExtension(x).TrimStart('.').ToLower())).ToArray();
                     viewModel.AddFile(files);
                 }
         };

@@ -79,7 +79,6 @@ public partial class AudioExtractView
             // The vertical DPI factor, e.g. 1.25 at 120 DPI, turns device pixels (500, 250) into
             // (400, 200).
             scale = droper.HwndSource.CompositionTarget.TransformToDevice.M22;
-            droper.AddHook();
         };
         IsVisibleChanged += (_, e) =>
         {
@@ -134,7 +133,7 @@ public partial class AudioExtractView
                     // Keeps paths whose extension, minus the dot, is among the media formats, and
                     // calls AddFile even with an empty result.
                     var files = droper.DropFilePaths.Where(x =>
-                        FileFomatHelper.MediaFormats.Contains(Path.GetExtension(x).TrimStart('.'))).ToArray();
+                        FileFomatHelper.MediaFormats.Contains(Path.GetExtension(x).TrimStart('.').ToLower())).ToArray();
                     viewModel.AddFile(files);
                 }
         };

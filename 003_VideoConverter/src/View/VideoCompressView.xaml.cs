@@ -1,7 +1,7 @@
 /*
  * Hosts the compression page, which takes files dropped on the main window through an
- * ElevatedFileDroper hook rather than WPF's own drag-and-drop. The hook is attached once the main
- * window's handle exists, removed while the page is hidden and added back when it is shown. Each
+ * ElevatedFileDroper hook rather than WPF's own drag-and-drop. The hook is attached while the page
+ * is shown, once the main window's handle exists, and removed while the page is hidden. Each
  * drop point is converted from device pixels to layout units and accepted only over lbSource or
  * gridEmpty. The paths are then filtered by extension against FileFomatHelper.MediaFormats and
  * passed to the view model's AddFile.
@@ -65,7 +65,7 @@ namespace VideoConverter.View
             double scale = 1d;
             ElevatedFileDroper droper = new ElevatedFileDroper();
             // SourceInitialized is raised only once, so this view must be created before the main
-            // window's handle exists, or the hook is never attached.
+            // window's handle exists, or the hook never gets that handle.
             Application.Current.MainWindow.SourceInitialized += (sender, e) =>
             {
                 WindowInteropHelper interopHelper = new WindowInteropHelper(Application.Current.MainWindow);
@@ -73,7 +73,6 @@ namespace VideoConverter.View
                 // Vertical device scale, used for both axes; at 150% scaling a drop at (300, 450)
                 // becomes (200, 300).
                 scale = droper.HwndSource.CompositionTarget.TransformToDevice.M22;
-                droper.AddHook();//添加钩子监听
             };
 
             this.IsVisibleChanged += (sender, e) =>
@@ -134,7 +133,7 @@ namespace VideoConverter.View
                         // AddFile receives an empty array when no path matches.
                         var files = droper.DropFilePaths.Where(x =>
                             FileFomatHelper.MediaFormats.Contains(System.IO.Path.GetExtension(x)
-                                .TrimStart(new[] { '.' }))).ToArray();
+                                .TrimStart(new[] { '.' }).ToLower())).ToArray();
                         model.AddFile(files);
                     }
                 }

@@ -60,7 +60,6 @@ namespace VideoConverter.View
                 var interopHelper = new System.Windows.Interop.WindowInteropHelper(Application.Current.MainWindow);
                 droper.HwndSource = System.Windows.Interop.HwndSource.FromHwnd(interopHelper.Handle);
                 scale = droper.HwndSource.CompositionTarget.TransformToDevice.M22;
-                droper.AddHook();
             };
             this.IsVisibleChanged += (o, e) =>
             {
@@ -109,7 +108,7 @@ namespace VideoConverter.View
                     {
                         // Keeps only paths whose extension, without the dot, is listed in
                         // MediaFormats; AddFile still runs if no path remains.
-                        var path = droper.DropFilePaths.Where(x => FileFomatHelper.MediaFormats.Contains(System.IO.Path.GetExtension(x).TrimStart('.'))).ToArray();
+                        var path = droper.DropFilePaths.Where(x => FileFomatHelper.MediaFormats.Contains(System.IO.Path.GetExtension(x).TrimStart('.').ToLower())).ToArray();
 
                         data.AddFile(path);
                     }

@@ -93,7 +93,6 @@ namespace VideoConverter.View
 				// M22 is the vertical device scale, for example 1.25 at 120 DPI; it is used below
 				// to turn device pixels into WPF units.
 				scale = droper.HwndSource.CompositionTarget.TransformToDevice.M22;
-				droper.AddHook();
 			};
 			this.IsVisibleChanged += (o, e) =>
 			{
@@ -138,7 +137,7 @@ namespace VideoConverter.View
 					{
 						// Paths whose extension is not in MediaFormats are dropped; AddFile
 						// receives the rest, which may be an empty array.
-						var path = droper.DropFilePaths.Where(x => FileFomatHelper.MediaFormats.Contains(System.IO.Path.GetExtension(x).TrimStart('.'))).ToArray();
+						var path = droper.DropFilePaths.Where(x => FileFomatHelper.MediaFormats.Contains(System.IO.Path.GetExtension(x).TrimStart('.').ToLower())).ToArray();
 						data.AddFile(path);
 					}
 			};

@@ -49,7 +49,6 @@ namespace VideoConverter.View
 				var interopHelper = new System.Windows.Interop.WindowInteropHelper(Application.Current.MainWindow);
 				droper.HwndSource = System.Windows.Interop.HwndSource.FromHwnd(interopHelper.Handle);
 				scale = droper.HwndSource.CompositionTarget.TransformToDevice.M22;
-				droper.AddHook();
 			};
 			this.IsVisibleChanged += (o, e) =>
 			{
@@ -95,7 +94,7 @@ namespace VideoConverter.View
                 if (fileContainsPoint || fileContainsPoint2)
                     if (DataContext is ViewModel.VideoMergeViewModel data)
 					{
-						 var path = droper.DropFilePaths.Where(x => FileFomatHelper.MediaFormats.Contains(System.IO.Path.GetExtension(x).TrimStart('.'))).ToArray();
+						 var path = droper.DropFilePaths.Where(x => FileFomatHelper.MediaFormats.Contains(System.IO.Path.GetExtension(x).TrimStart('.').ToLower())).ToArray();
 
                         data.AddFile(path);
 					}

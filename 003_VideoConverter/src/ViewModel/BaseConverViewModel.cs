@@ -907,8 +907,8 @@ namespace VideoConverter.ViewModel
                     }
                 }
 
-                // If AudioConvertTask failed and returned null, Task.WhenAll throws on the null
-                // entry and the catch below ends the method with no dialog.
+                // If AudioConvertTask failed, the row is marked failed and its task is already
+                // complete.
                 List<Task> tasks = new List<Task> { AudioConvertTask(mediaFileModel) };
                 await Task.WhenAll(tasks);
                 // VIP users get a result dialog only when the output file exists; non-VIP users
@@ -1054,7 +1054,7 @@ namespace VideoConverter.ViewModel
 
         /// <summary>
         /// Works out a free export path and starts the ffmpeg run; any exception marks the row
-        /// failed and returns null instead of a task.
+        /// failed and returns a completed task, so the other rows go on.
         /// </summary>
         public Task AudioConvertTask(MediaFileModel mediaFileModel)
         {
@@ -1089,7 +1089,7 @@ namespace VideoConverter.ViewModel
             catch (Exception)
             {
                 ConvertFail(mediaFileModel);
-                return null;
+                return Task.CompletedTask;
             }
 
         }

@@ -51,8 +51,8 @@ namespace VideoConverter.ViewModel
         public SuffixPicEnum SuffixPicEnum { get => suffixPicEnum;
             set {
                 Set(ref suffixPicEnum, value);
-                // Same pattern: the new suffix goes into the Foramt of every current file, and
-                // StartPicToFile later uses it as the output extension.
+                // Same pattern: the new suffix goes into the Foramt of every current file;
+                // StartPicToFile writes it again, so files added later take it too.
                 ChangeSuffix();
                 
             } 
@@ -242,10 +242,11 @@ namespace VideoConverter.ViewModel
         public Task StartPicToFile(MediaFileModel mediaFileModel)
         {
             //转换图片格式：修改后缀
+            mediaFileModel.MediaFormatItem.Foramt = SuffixPicEnum.ToString();
             mediaFileModel.TransFileExportPath = Path.Combine(ValueBase.OutputFolder, mediaFileModel.OutFileName + "." + mediaFileModel.MediaFormatItem.Foramt.ToLower());
             // The export path is set before conversion starts; for example, OutFileName "photo"
-            // with Foramt "PNG" gives photo.png under ValueBase.OutputFolder, and this is the path
-            // the existence checks later test.
+            // with the format box at PNG gives photo.png under ValueBase.OutputFolder, and this is
+            // the path the existence checks later test.
             return PicTransArgram(mediaFileModel);
         }
 

@@ -39,8 +39,8 @@ namespace VideoConverter.ViewModel
     public class VideoMergeViewModel : ViewModelBase
     {
         /// <summary>
-        /// Rows in join order. A row's position here is also the number written as its stream index
-        /// when the filter graph is built.
+        /// Rows in join order. A checked row's position among the checked rows is also the number
+        /// written as its stream index when the filter graph is built.
         /// </summary>
         private ObservableCollection<MediaFileModel> mediaFiles = new ObservableCollection<MediaFileModel>();
         public ObservableCollection<MediaFileModel> MediaFiles
@@ -483,9 +483,10 @@ namespace VideoConverter.ViewModel
 
                 // -progress pipe:1 asks FFmpeg to write machine-readable progress to standard
                 // output, and -loglevel warning keeps other output short. The inputs are the
-                // checked rows in list order.
+                // checked rows in list order; the graph below joins them alone.
+                var files = MediaFiles.Where(x => x.IsChecked).ToList();
                 string cmd = "-hide_banner -loglevel warning -progress pipe:1 " +
-                    string.Join(" ", MediaFiles.Where(x => x.IsChecked).Select(n => $"-i \"{n.FilePath}\""));
+                    string.Join(" ", files.Select(n => $"-i \"{n.FilePath}\""));
 
                 // The extension always comes from OutMediaFormat; for example, holiday.avi with
                 // MP4 output becomes holiday plus .mp4 in TargetOutPath.
@@ -507,9 +508,9 @@ namespace VideoConverter.ViewModel
                 // 90 s give 150.
                 double totalSeconds = MediaFiles.Where(item => item.IsChecked).Sum(item => item.Duration.TotalSeconds);
 
-                // Only rows with a non-empty BitRate take part in the audio concat. BitRate is
-                // filled in from the probe when a file loads.
-                var allAudioMediaFiles = MediaFiles.Where(x => !string.IsNullOrEmpty(x.BitRate)).ToList();
+                // Only checked rows with a non-empty BitRate take part in the audio concat.
+                // BitRate is filled in from the probe when a file with sound loads.
+                var allAudioMediaFiles = files.Where(x => !string.IsNullOrEmpty(x.BitRate)).ToList();
                 int index = 0;
                 {
                     double videoWidth = 0;
@@ -529,11 +530,11 @@ namespace VideoConverter.ViewModel
 
                         double maxClipTime = 180 / allAudioMediaFiles.Count * 1000;
 
-                        // index is the row's position in MediaFiles and is written as the input
-                        // number in [index:a].
+                        // index is the row's position among the checked rows, the inputs, and is
+                        // written as the input number in [index:a].
                         foreach (var fm in allAudioMediaFiles)
                         {
-                            index = MediaFiles.IndexOf(fm);
+                            index = files.IndexOf(fm);
                             var beginTime = 0.0;
                             var endTime = 0.0;
                             // With a clip range, the start is kept and the end is capped at start
@@ -590,7 +591,7 @@ namespace VideoConverter.ViewModel
                         // straight into the concat list, with no time cap.
                         foreach (var fm in allAudioMediaFiles)
                         {
-                            index = MediaFiles.IndexOf(fm);
+                            index = files.IndexOf(fm);
                             if (fm.ClipInfo != null)
                             {
                                 //The starting time can be obtained from  fm.ClipInfo.StartTime.TotalMilliseconds;
@@ -615,20 +616,20 @@ namespace VideoConverter.ViewModel
                     // Video labels use the same scheme but are seeded with FileGuid alone. item1
                     // is the ordered concat input list, and item2, the sum of those numbers, names
                     // the joined video; for example, labels 1200 and 3400 give o4600.
-                    var item1 = string.Join("", MediaFiles.Select(item => "[o" + new Random(item.FileGuid.GetHashCode()).Next(1000, 5000) + "]"));
-                    var item2 = MediaFiles.Sum(x => new Random(x.FileGuid.GetHashCode()).Next(1000, 5000));
+                    var item1 = string.Join("", files.Select(item => "[o" + new Random(item.FileGuid.GetHashCode()).Next(1000, 5000) + "]"));
+                    var item2 = files.Sum(x => new Random(x.FileGuid.GetHashCode()).Next(1000, 5000));
                     if (OutMediaFormat.MediaType == MediaType.Video)
                     {
                         index = 0;
 
-                        // Free-use share for video, computed as for audio but over all rows.
-                        double maxClipTime = 180 / MediaFiles.Count() * 1000;
+                        // Free-use share for video, computed as for audio but over the checked rows.
+                        double maxClipTime = 180 / files.Count() * 1000;
 
-                        // The first row sets the reference frame size videoMax: its probed
+                        // The first checked row sets the reference frame size videoMax: its probed
                         // resolution, or its rounded crop size when it has a clip. For example, a
                         // first row cropped to 1280.4 by 720 gives 1280 by 720.
-                        var refWidth = MediaFiles.FirstOrDefault();
-                        var videoMax = GetVideoWidhtAndHeight(MediaFiles.FirstOrDefault().Resolution);
+                        var refWidth = files.FirstOrDefault();
+                        var videoMax = GetVideoWidhtAndHeight(files.FirstOrDefault().Resolution);
                         if (refWidth.ClipInfo != null)
                         {
                             double width = Math.Round(refWidth.ClipInfo.ClipRect.Width, 0);
@@ -640,7 +641,7 @@ namespace VideoConverter.ViewModel
 						if (!filter_complex.EndsWith("\"") & !filter_complex.EndsWith(";"))
 							filter_complex += ";";
 
-                        foreach (var fm in MediaFiles)
+                        foreach (var fm in files)
                         {
                             var beginTime = 0.0;
                             var endTime = 0.0;
@@ -850,7 +851,7 @@ namespace VideoConverter.ViewModel
                         }
 
                         //将所有视频流拼接进一个新的流
-                        filter_complex += $"{item1}concat=n={MediaFiles.Count()}:v=1:a=0,fps=fps=30[o{item2}]";
+                        filter_complex += $"{item1}concat=n={files.Count()}:v=1:a=0,fps=fps=30[o{item2}]";
 
                         // Free output loads the watermark image from FFmpegUtil as a movie source
                         // and overlays it at the centre, producing o180.

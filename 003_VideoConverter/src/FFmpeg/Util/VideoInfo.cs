@@ -1,7 +1,8 @@
 /*
  * What ffprobe tells of a video file (FFmpegUtil.GetVideoInfo). BitRate is the audio bit rate in
- * kbit/s ("128"), "" when the audio stream names none, and null when the file has no audio; the
- * converters leave the audio out when it is null.
+ * kbit/s ("128"), measured from the packets where the audio stream names none (MKV), "" when that
+ * gives nothing, and null when the file has no audio; the converters leave the audio out when it
+ * is null.
  */
 using System;
 
