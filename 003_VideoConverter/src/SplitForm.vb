@@ -66,11 +66,12 @@ Public Class SplitForm
 	End Sub
 
 	''' <summary>
-	''' Shows the split settings of the items, each starting from its own split by time or number.
+	''' Shows the split settings of the listed items (not a trimmed item's hidden parent), each starting
+	''' from its own split by time or number.
 	''' </summary>
 	Public Overloads Function ShowDialog(ByVal items As List(Of PlayListItem)) As DialogResult
-		_items = items
-		_splitOption = items.ConvertAll(Function(item) New SplitOption(item.SplitByTime, item.SplitByNumber))
+		_items = items.FindAll(Function(item) item.Visible)
+		_splitOption = _items.ConvertAll(Function(item) New SplitOption(item.SplitByTime, item.SplitByNumber))
 		' Load fills the preview list again each time the dialog is shown.
 		ImgPreList.Clear()
 		Return MyBase.ShowDialog()

@@ -52,7 +52,7 @@ Namespace VideoConverter.ProFile.Controls
             ' btn_search
             ' 
             btn_search.Caption = ""
-            btn_search.LabHint = False
+            btn_search.LabHint = True
             btn_search.Location = New Point(109, 9)
             btn_search.MouDisabled = Nothing
             btn_search.MouDisabledB = Nothing
@@ -70,7 +70,7 @@ Namespace VideoConverter.ProFile.Controls
             ' btn_down
             ' 
             btn_down.Caption = ""
-            btn_down.LabHint = False
+            btn_down.LabHint = True
             btn_down.Location = New Point(142, 243)
             btn_down.MouDisabled = Nothing
             btn_down.MouDisabledB = Nothing
@@ -88,7 +88,7 @@ Namespace VideoConverter.ProFile.Controls
             ' btn_up
             ' 
             btn_up.Caption = ""
-            btn_up.LabHint = False
+            btn_up.LabHint = True
             btn_up.Location = New Point(109, 243)
             btn_up.MouDisabled = Nothing
             btn_up.MouDisabledB = Nothing
@@ -106,7 +106,8 @@ Namespace VideoConverter.ProFile.Controls
             ' btn_custom
             ' 
             btn_custom.Caption = "Customize"
-            btn_custom.LabHint = False
+            btn_custom.ShowCaption = True
+            btn_custom.LabHint = True
             btn_custom.Location = New Point(3, 243)
             btn_custom.MouDisabled = Nothing
             btn_custom.MouDisabledB = Nothing
