@@ -7,10 +7,11 @@ Imports VideoConverter.ProFile.Controls
 
 ''' <summary>
 ''' Runs the VB program as Sub Main runs it, unregistered, with its output and snapshot folders
-''' in the temp folder and a timer standing in for the user. Each tick closes the register dialog, answers
-''' message boxes (No to opening the output folder, OK or Yes to the rest; their texts go to
-''' Messages) and runs the test's steps in turn on the UI thread, each once the one before returned
-''' True. A tick does not come again while one runs, so what opens a modal dialog goes through Act.
+''' in the temp folder and a timer standing in for the user. Each tick closes the register
+''' dialog, answers message boxes (No to opening the output folder, OK or Yes to the rest; their
+''' texts go to Messages) and runs the test's steps in turn on the UI thread, each once the one
+''' before returned True. A tick does not come again while one runs, so what opens a modal dialog
+''' goes through Act.
 ''' After the last step, a failed one or two minutes, the program is closed and Run reports; past
 ''' two minutes every open dialog is closed first, from the tick or, where a step hangs in one,
 ''' from a watchdog thread.
