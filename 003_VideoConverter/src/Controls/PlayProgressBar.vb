@@ -191,7 +191,9 @@ Partial Public Class PlayProgressBar
         If ProgressBackImage IsNot Nothing Then
             e.Graphics.DrawImage(ProgressBackImage, _elementOffset_x, _elementOffset_y, ProgressWidth, ProgressHeight)
         Else
-            e.Graphics.FillRectangle(New SolidBrush(BackColor), _elementOffset_x, _elementOffset_y, ProgressWidth, ProgressHeight)
+            Using v_backBrush As New SolidBrush(BackColor)
+                e.Graphics.FillRectangle(v_backBrush, _elementOffset_x, _elementOffset_y, ProgressWidth, ProgressHeight)
+            End Using
         End If
 
         If ForeImage IsNot Nothing AndAlso ValueTemp <> 0 AndAlso MaxValue <> 0 Then
@@ -206,7 +208,9 @@ Partial Public Class PlayProgressBar
         Else
             ' This branch also runs when ValueTemp is 0, drawing a zero-width fill. MaxValue is
             ' never 0, because its setter turns values of 0 or less into 1.
-            e.Graphics.FillRectangle(New System.Drawing.SolidBrush(ForeColor), CSng(_elementOffset_x), CSng(_elementOffset_y), CSng((ProgressWidth * ValueTemp) \ MaxValue), CSng(ProgressHeight))
+            Using v_foreBrush As New System.Drawing.SolidBrush(ForeColor)
+                e.Graphics.FillRectangle(v_foreBrush, CSng(_elementOffset_x), CSng(_elementOffset_y), CSng((ProgressWidth * ValueTemp) \ MaxValue), CSng(ProgressHeight))
+            End Using
         End If
 
         ' The thumb is drawn only while the pointer is over the control, unless
@@ -215,7 +219,9 @@ Partial Public Class PlayProgressBar
             If ValueBtnImage IsNot Nothing Then
                 e.Graphics.DrawImage(ValueBtnImage, ValueBtnRectangle)
             Else
-                e.Graphics.FillEllipse(New SolidBrush(ValueBtnColor), ValueBtnRectangle)
+                Using v_btnBrush As New SolidBrush(ValueBtnColor)
+                    e.Graphics.FillEllipse(v_btnBrush, ValueBtnRectangle)
+                End Using
             End If
         End If
     End Sub
@@ -458,8 +464,8 @@ Partial Public Class PlayProgressBar
             ' Compares references, so assigning the same bitmap again skips the recomputation.
             If _valueBtnImage IsNot value Then
                 _valueBtnImage = value
-                BtnRectangleChanged(Me, New System.EventArgs)
                 SetElementOffset()
+                BtnRectangleChanged(Me, New System.EventArgs)
                 Me.Invalidate(ValueBtnRectangle)
             End If
         End Set
