@@ -113,9 +113,9 @@ Namespace VideoConverter.Controls
                     Select Case MouseEn
                         Case 1  '普通状态
                             ' Only the regular Normal picture decides whether anything is drawn.
-                            ' When BtnState is on, the B-set picture is drawn in its place.
+                            ' When BtnState is on and a B-set picture is set, it is drawn in its place.
                             If RBtnBmp.Normal IsNot Nothing Then  '背景图片是否存在
-                                If BtnState Then
+                                If BtnState AndAlso MBtnBmp.Normal IsNot Nothing Then
                                     localGraphics.DrawImage(MBtnBmp.Normal, 0, 0)
 
                                 Else
@@ -125,7 +125,7 @@ Namespace VideoConverter.Controls
                             End If
                         Case 2 '按下状态
                             If RBtnBmp.MouseDown IsNot Nothing Then
-                                If BtnState Then
+                                If BtnState AndAlso MBtnBmp.MouseDown IsNot Nothing Then
                                     localGraphics.DrawImage(MBtnBmp.MouseDown, 0, 0)
 
                                 Else
@@ -137,7 +137,7 @@ Namespace VideoConverter.Controls
 
                         Case 4 '鼠标上方
                             If RBtnBmp.MouseOn IsNot Nothing Then
-                                If BtnState Then
+                                If BtnState AndAlso MBtnBmp.MouseOn IsNot Nothing Then
                                     localGraphics.DrawImage(MBtnBmp.MouseOn, 0, 0)
                                 Else
                                     localGraphics.DrawImage(RBtnBmp.MouseOn, 0, 0)
@@ -183,6 +183,7 @@ Namespace VideoConverter.Controls
                     pointf = New PointF(x, (Me.Height - fontSize.Height) / 2.0!)
                 End If
                 G2D.DrawString(drawstring, Me.Font, b, pointf)
+                b.Dispose()
             End If
             localGraphics.Dispose()
             image.Dispose()
