@@ -248,6 +248,12 @@ Namespace VideoConverter.Convercer
                                 ' window handle receives the encoder's messages, and no render
                                 ' window is passed.
                                 Dim iReturn As Integer = FuncDLL.StartConvert(mediaInfoArrPtr, converterItemsInfo(_convertIndex).Length, convertOptionPtr, IntPtr.Zero, 0, 0, tempItem.Handle)
+                                For i As Integer = 0 To converterItemsInfo(_convertIndex).Length - 1
+                                    Marshal.DestroyStructure(New IntPtr(mediaInfoArrPtr.ToInt64() + converterItemsInfo(_convertIndex)(i).Cbsize * i), GetType(MediaItem))
+                                Next
+                                Marshal.FreeHGlobal(mediaInfoArrPtr)
+                                Marshal.DestroyStructure(convertOptionPtr, GetType(ConvertOption))
+                                Marshal.FreeHGlobal(convertOptionPtr)
 
                                 ' Sub convert process and restore operation of conversion control thread
                                 If iReturn <> 0 Then
@@ -269,8 +275,9 @@ Namespace VideoConverter.Convercer
                         IsConverting = False
                     End If
                 Catch ex As Exception
-                    ' An exception here queues no code.
+                    ' An exception here queues code 1, which stops the run.
                     MessageBox.Show("Failed to convert." & Chr(10) & ex.Message)
+                    FunctionIdens = 1
                 End Try
             End SyncLock
         End Sub
@@ -493,21 +500,21 @@ Namespace VideoConverter.Convercer
         ''' </summary>
         Public Shared Property [FunctionIdens]() As Integer
             Private Get
-                If _functionIdens.Count = 0 Then
-                    SyncLock _waitIdentity
+                SyncLock _waitIdentity
+                    While _functionIdens.Count = 0
                         Threading.Monitor.Wait(_waitIdentity)
-                    End SyncLock
-                End If
-                Dim result As Integer = _functionIdens(0)
-                If result <> 1 Then
-                    _functionIdens.RemoveAt(0)
-                End If
-                Return result
+                    End While
+                    Dim result As Integer = _functionIdens(0)
+                    If result <> 1 Then
+                        _functionIdens.RemoveAt(0)
+                    End If
+                    Return result
+                End SyncLock
             End Get
             Set(ByVal value As Integer)
                 ' Appends the code and wakes any reader blocked in the getter.
-                _functionIdens.Add(value)
                 SyncLock _waitIdentity
+                    _functionIdens.Add(value)
                     Threading.Monitor.PulseAll(_waitIdentity)
                 End SyncLock
             End Set
