@@ -85,21 +85,27 @@ Public Class CustomListView
         If Not Me.ColumnsHeaderBackImage Is Nothing Then
             e.Graphics.DrawImage(Me.ColumnsHeaderBackImage, e.Bounds, New Rectangle(0, 0, Me.ColumnsHeaderBackImage.Width, Me.ColumnsHeaderBackImage.Height), GraphicsUnit.Pixel)
         Else
-            e.Graphics.FillRectangle(New SolidBrush(Me.ColumnsHeaderBackColor), e.Bounds)
+            Using backBrush As New SolidBrush(Me.ColumnsHeaderBackColor)
+                e.Graphics.FillRectangle(backBrush, e.Bounds)
+            End Using
         End If
 
         Try
-            Dim whiteBrush As New LinearGradientBrush(e.Bounds, Color.FromArgb(44, 105, 140), Color.FromArgb(30, 135, 174), LinearGradientMode.Vertical)
-            Dim blackBrush As New LinearGradientBrush(e.Bounds, Color.FromArgb(30, 135, 174), Color.FromArgb(44, 105, 140), LinearGradientMode.Vertical)
-            ' Divider on the header's right edge, running from the vertical middle to the bottom.
-            e.Graphics.DrawLine(New Pen(blackBrush), Fix(e.Bounds.Right - 1), Fix((e.Bounds.Bottom - 1) \ 2), Fix(e.Bounds.Right - 1), Fix(e.Bounds.Bottom - 1))
+            Using whiteBrush As New LinearGradientBrush(e.Bounds, Color.FromArgb(44, 105, 140), Color.FromArgb(30, 135, 174), LinearGradientMode.Vertical), _
+                  blackBrush As New LinearGradientBrush(e.Bounds, Color.FromArgb(30, 135, 174), Color.FromArgb(44, 105, 140), LinearGradientMode.Vertical), _
+                  dividerPen As New Pen(blackBrush)
+                ' Divider on the header's right edge, running from the vertical middle to the bottom.
+                e.Graphics.DrawLine(dividerPen, Fix(e.Bounds.Right - 1), Fix((e.Bounds.Bottom - 1) \ 2), Fix(e.Bounds.Right - 1), Fix(e.Bounds.Bottom - 1))
+            End Using
 
         Catch ex As Exception
             MessageBox.Show("Failed to paint." & vbLf & ex.Message)
         End Try
 
         ' Text is drawn last so it sits on top of the background.
-        PrintString(e.Graphics, New SolidBrush(Me.ForeColor), e.Header.Text, e.Bounds, e.Font)
+        Using textBrush As New SolidBrush(Me.ForeColor)
+            PrintString(e.Graphics, textBrush, e.Header.Text, e.Bounds, e.Font)
+        End Using
     End Sub
 
 #End Region
@@ -134,10 +140,21 @@ Public Class CustomListView
     Protected Overrides Sub OnDrawItem(ByVal e As DrawListViewItemEventArgs)
         If e.Item.Selected Then
             ' Only selected rows get a background. Others keep whatever is already there.
-            e.Graphics.FillRectangle(New SolidBrush(Me._selectedBackColor), e.Bounds)
+            Using selBrush As New SolidBrush(Me._selectedBackColor)
+                e.Graphics.FillRectangle(selBrush, e.Bounds)
+            End Using
         End If
 
-        PrintString(e.Graphics, New SolidBrush(Me.ForeColor), e.Item.Text, New Rectangle(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height), Me.Font)
+        Dim textWidth As Integer = e.Bounds.Width
+        If Me.View = System.Windows.Forms.View.Details AndAlso Me.Columns.Count > 0 Then
+            If Me.Columns(0).Width < textWidth Then
+                textWidth = Me.Columns(0).Width
+            End If
+        End If
+
+        Using textBrush As New SolidBrush(Me.ForeColor)
+            PrintString(e.Graphics, textBrush, e.Item.Text, New Rectangle(e.Bounds.X, e.Bounds.Y, textWidth, e.Bounds.Height), Me.Font)
+        End Using
     End Sub
 
 #End Region
@@ -151,7 +168,9 @@ Public Class CustomListView
             Return
         End If
 
-        PrintString(e.Graphics, New SolidBrush(Me.ForeColor), e.SubItem.Text, e.Bounds, Me.Font)
+        Using textBrush As New SolidBrush(Me.ForeColor)
+            PrintString(e.Graphics, textBrush, e.SubItem.Text, e.Bounds, Me.Font)
+        End Using
     End Sub
 
 #End Region
