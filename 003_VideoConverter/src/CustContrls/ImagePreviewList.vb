@@ -73,6 +73,8 @@ Partial Public Class ImagePreviewList
             Me.ShowPicPanel.Width = (((Me._imageList.Item(0)).Width + Me.ElementSpacing) * Me._imageList.Count) + Me.ElementSpacing
         End If
         If (Me.ShowPicPanel.Width <= Me.ImageBorderPan.Width) Then
+            Me.RollPic.Left = Me.ImageBorderPan.Left
+            Me.ShowPicPanel.Left = 0
             Me.RollPic.Visible = False
         Else
             ' Pixels of strip scrolled per pixel of bar travel; a 800-wide strip in a 347-wide
@@ -86,6 +88,7 @@ Partial Public Class ImagePreviewList
         ' Clearing the selection first sets the index to -1 and lifts the border box off the item
         ' before the items are disposed.
         Me.SelectedItem = Nothing
+        Me.DeleteBtn.Parent = Nothing
         Me.ShowPicPanel.Controls.Clear
         Do While Not (Me._imageList.Count = 0)
             Me._imageList.Item(0).Dispose
@@ -104,8 +107,9 @@ Partial Public Class ImagePreviewList
             Dim parent As PictureBox = (TryCast((DeleteBtn.Parent), PictureBox))
             If (Not (parent Is Nothing)) Then
                 Dim value As Integer = Me._imageList.IndexOf(parent)
-                ' Detached first so disposing the item does not dispose the button with it.
+                ' Detached first so disposing the item does not dispose the button or the border box with it.
                 Me.DeleteBtn.Parent = Nothing
+                Me._btPicBorderBox.Parent = Nothing
                 Me.ShowPicPanel.Controls.Remove(parent)
                 Me._imageList.Remove(parent)
                 parent.Dispose
