@@ -22,6 +22,7 @@ Namespace VideoConverter.CustContrls
 				_selectedItemColor = value
 				' Rebuilt on every set so the list highlight follows the colour; the constructor
 				' sets it, so drawing never finds it unset.
+				If _brush_item_back IsNot Nothing Then _brush_item_back.Dispose()
 				_brush_item_back = New SolidBrush(_selectedItemColor)
 			End Set
 		End Property
@@ -65,7 +66,7 @@ Namespace VideoConverter.CustContrls
 
 				e.Graphics.FillRectangle(_drawBrush, e.Bounds)
 
-				Dim rectimg As New Rectangle(0, 0, 0, 0)
+				Dim rectimg As New Rectangle(e.Bounds.X, e.Bounds.Y, 0, 0)
 
 				If ShowImage Then
 					' Items that are not NewComboboxItem draw text only.
@@ -87,6 +88,8 @@ Namespace VideoConverter.CustContrls
 
 				Dim sb As Brush = New SolidBrush(fore_color)
 				e.Graphics.DrawString(strText, e.Font, sb, rectText, _stringFormat)
+				sb.Dispose()
+				_stringFormat.Dispose()
 				' Raises DrawItem after the custom drawing.
 				MyBase.OnDrawItem(e)
 			End If
