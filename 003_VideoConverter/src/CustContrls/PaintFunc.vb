@@ -13,8 +13,9 @@ Namespace VideoConverter.CustContrls
 			' at x=99, y=29.
 			rectangle = New Rectangle(rectangle.X, rectangle.Y, rectangle.Width - 1, rectangle.Height - 1)
 
-			Dim pen As New Pen(borderColor, borderWidth)
-			g.DrawPath(pen, getRoundRectangle(rectangle, r))
+			Using pen As New Pen(borderColor, borderWidth), path As GraphicsPath = getRoundRectangle(rectangle, r)
+				g.DrawPath(pen, path)
+			End Using
 		End Sub
 
 		Private Shared Function getRoundRectangle(ByVal rectangle As Rectangle, ByVal r As Integer) As GraphicsPath
