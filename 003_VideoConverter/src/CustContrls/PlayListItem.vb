@@ -370,6 +370,9 @@ Namespace VideoConverter.CustContrls
 
             tempG.Dispose()
             tempBack.Dispose()
+            tempO.Dispose()
+            tempOperation.Dispose()
+            tempbrush.Dispose()
             tempPartialimageG.Dispose()
             tempPartialImage.Dispose()
 
@@ -761,15 +764,15 @@ Namespace VideoConverter.CustContrls
                             Exit For
                         End If
                         cyc += 1
-                        ' cyc counts inner and outer steps and stops the scan after 500 of them,
-                        ' so a very long name cannot keep this handler looping.
-                        If cyc >= 500 Then
+                        ' cyc counts inner and outer steps and stops the scan once it passes the
+                        ' most a full pass over the name can take, so this handler cannot keep looping.
+                        If cyc > (invalidFileNameChars.Length + 1) * OutNameText.Text.Length Then
                             Exit For
                         End If
                     Next
                     j += 1
                     cyc += 1
-                    If cyc >= 500 Then
+                    If cyc > (invalidFileNameChars.Length + 1) * OutNameText.Text.Length Then
                         Exit Try
                     End If
                 End While
@@ -815,6 +818,7 @@ Namespace VideoConverter.CustContrls
                     ' committing the name threw.
                     If _hMouseHook <> 0 Then
                         FuncDLL.UnhookWindowsHookEx(_hMouseHook)
+                        _hMouseHook = 0
                     End If
                 End Try
             End If
@@ -936,6 +940,9 @@ Namespace VideoConverter.CustContrls
                     Exit Select
                 Case ConvertStates.FAILED
                     StopBtn.Visible = False
+                    If timerConverter IsNot Nothing Then
+                        timerConverter.Stop()
+                    End If
 
                     Dim parentView = TryCast(Me.Parent, PlayListView)
                     If parentView IsNot Nothing AndAlso parentView.ListItemsConvertStateFailedImage IsNot Nothing Then
@@ -1059,7 +1066,11 @@ Namespace VideoConverter.CustContrls
         Private Sub PlayListItem_SizeChanged(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.SizeChanged
             '测试
             Me.Height = MainImage.Height
+            Dim oldBackImage = MainImage.Image
             MainImage.Image = GetBackImage()
+            If oldBackImage IsNot Nothing Then
+                oldBackImage.Dispose()
+            End If
             pan_operation.Left = Me.Width - pan_operation.Width
         End Sub
 
@@ -1160,6 +1171,7 @@ Namespace VideoConverter.CustContrls
                 Dim g As Graphics = Graphics.FromImage(mouNormal)
                 ' 居中绘制
                 g.DrawImage(_convertTypeImage, (mouNormal.Width - _convertTypeImage.Width) \ 2, (mouNormal.Height - _convertTypeImage.Height) \ 2)
+                g.Dispose()
                 ConvertTypeBtn.MouNormal = mouNormal
 
                 Dim g1 As Graphics = Graphics.FromImage(mouOn)
@@ -1173,6 +1185,8 @@ Namespace VideoConverter.CustContrls
                 End If
                 g1.DrawImage(_convertTypeImage, (mouOn.Width - _convertTypeImage.Width) \ 2, (mouOn.Height - _convertTypeImage.Height) \ 2)
                 g2.DrawImage(_convertTypeImage, (mouDown.Width - _convertTypeImage.Width) \ 2 + 1, (mouDown.Height - _convertTypeImage.Height) \ 2 + 1)
+                g1.Dispose()
+                g2.Dispose()
 
                 ConvertTypeBtn.MouMouseOn = mouOn
                 ConvertTypeBtn.MouMouseDown = mouDown
@@ -1180,6 +1194,9 @@ Namespace VideoConverter.CustContrls
         End Sub
 
         Private Sub SetHook()
+            If _hMouseHook > 0 Then
+                Return
+            End If
             ' The delegate is kept in a Shared field so it stays reachable while the native hook
             ' holds a pointer to it. A local delegate could be collected while the hook is still
             ' installed.
