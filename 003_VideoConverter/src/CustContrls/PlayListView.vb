@@ -59,7 +59,7 @@ Public Class PlayListView
             _elementLineSpacing = value
         End Set
     End Property
-    Dim _items As List(Of PlayListItem) = Nothing
+    Dim _items As List(Of PlayListItem) = New List(Of PlayListItem)
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
     <System.ComponentModel.Bindable(False)> _
     <System.ComponentModel.Browsable(False)> _
@@ -342,12 +342,14 @@ Public Class PlayListView
             ' deleting index 3 of 4 leaves Count 3, so the search starts at 2 and steps -1.
             ' Deleting index 1 starts at 1 and steps +1.
             Dim changeIndex As Integer = If(selectedIndex = ItemsList.Count, -1, 1)
-            ' Stops at the first visible item found in the search direction.
-            Do While SelectedItem Is Nothing
+            ' Stops at the first visible item found; a forward search that reaches the end
+            ' continues backwards from the deleted position.
+            Do While SelectedItem Is Nothing AndAlso selectedIndex >= 0
                 If selectedIndex = ItemsList.Count Then
-                    selectedIndex -= 1
+                    selectedIndex = index - 1
+                    changeIndex = -1
                 End If
-                If ItemsList.Item(selectedIndex).Visible Then
+                If selectedIndex >= 0 AndAlso ItemsList.Item(selectedIndex).Visible Then
                     SelectedItem = ItemsList.Item(selectedIndex)
                 End If
                 selectedIndex += changeIndex
@@ -436,8 +438,8 @@ Public Class PlayListView
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub PlayListView_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
-        ' ItemsList returns this field, so items can only be added after Load has created the
-        ' list.
+        ' ItemsList returns this field, which is created with the control; Load keeps an
+        ' existing list.
         If _items Is Nothing Then
             _items = New List(Of PlayListItem)
         End If
@@ -477,16 +479,14 @@ Public Class PlayListView
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function SetItemName(ByVal name As String, Optional ByVal pli As PlayListItem = Nothing) As String
-        ' Single pass in list order: each time the current candidate equals another item's name,
-        ' it becomes name_n. Example: items "a","a_1" with name "a" give "a_1", then "a_2". The
+        ' While the current candidate equals another item's name, it becomes name_n. Example:
+        ' items "a","a_1" with name "a" give "a_1", then "a_2". The
         ' item passed in is skipped so it does not clash with itself.
         Dim n As Integer = 1, tName As String = name
-        For Each pliTmp As PlayListItem In ItemsList
-            If pliTmp.VideoOutName = tName AndAlso pliTmp IsNot pli Then
-                tName = name & "_" & n
-                n += 1
-            End If
-        Next
+        Do While ItemsList.Exists(Function(pliTmp As PlayListItem) pliTmp.VideoOutName = tName AndAlso pliTmp IsNot pli)
+            tName = name & "_" & n
+            n += 1
+        Loop
         Return tName
     End Function
     ''' <summary>
