@@ -218,11 +218,12 @@ Public Class ElementObject
     ''' <remarks></remarks>
     Private Sub GetElementInfo(ByVal SelNodeX As XmlNode)
         Call InitElFont()
-        ' Only the font, BackColor, MoveText and ShowCaption are reset for each element. Position,
+        ' Only the font, BackColor, MoveText, ShowCaption and the ImageList rectangles are reset for each element. Position,
         ' picture rectangles, style, visibility and enabled state keep the previous control's
         ' values unless this node sets them, so a node should give every value its control uses.
         Call ClearData()
         ElementShowCaption = False
+        lstIMG.Clear()
         For Each x1 As XmlNode In SelNodeX.ChildNodes
             Dim sTag As String
             ' Every child node must carry a Name attribute. Without one, Attributes("Name") is
@@ -307,8 +308,8 @@ Public Class ElementObject
                 ElementStyle.StyleId = Convert.ToInt32(x1.InnerText)
             ElseIf sTag = "ImageList" Then
                 ' Entries are "left,top,width,height" joined by ';'. An empty entry, such as one
-                ' after a trailing ';', fails in Convert.ToInt32. lstIMG is never cleared, so
-                ' every ImageList node read so far adds to it.
+                ' after a trailing ';', fails in Convert.ToInt32. lstIMG is cleared for each
+                ' element, so it holds only this node's ImageList entries.
                 For Each sData As String In x1.InnerText.Split(";"c)
                     Dim DD() As String = sData.Split(","c)
                     Dim EL As RElement
@@ -992,8 +993,9 @@ Public Class ElementObject
             TrimLV.ElementTILengthL = ElementTILengthL
         ElseIf TypeOf control Is CustContrls.DRMImageList Then
             Dim TrimLV As CustContrls.DRMImageList = TryCast(control, CustContrls.DRMImageList)
-            ' Adds every rectangle gathered from ImageList nodes so far, in the order they were
-            ' read.
+            ' Replaces the list with the rectangles from this control's ImageList node, in the
+            ' order they were read.
+            TrimLV.ImageList.Clear()
             For Each ImageE As RElement In lstIMG
                 TrimLV.ImageList.Add(GetPicBmpT(ImageE))
             Next
@@ -1011,12 +1013,15 @@ Public Class ElementObject
         Dim ElS As ElementObject = New ElementObject(skinName, langName)
         ElS.targetForm = frm
         With ElS
-            If Not .ChangeFrm() Then
-                Return False
-            End If
-            ' Runs only after every control has been cut. The cuts are copies, so disposing the
-            ' sources here leaves the controls' images intact and releases the skin files.
-            Call .ClearBmp()
+            Try
+                If Not .ChangeFrm() Then
+                    Return False
+                End If
+            Finally
+                ' Runs after every control has been cut, or after loading or styling stops. The cuts are copies, so disposing the
+                ' sources here leaves the controls' images intact and releases the skin files.
+                Call .ClearBmp()
+            End Try
         End With
         Return True
     End Function
