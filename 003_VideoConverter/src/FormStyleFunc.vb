@@ -36,9 +36,12 @@ Friend Class FormStyleFunc
         m_Points.Add(New Point(1, clientHeight - 8))
         m_Points.Add(New Point(0, clientHeight - 10))
         Dim points() As Point = m_Points.ToArray
-        Dim m_GraphicsPath As New System.Drawing.Drawing2D.GraphicsPath
-        m_GraphicsPath.AddPolygon(points)
-        sender.Region = New Region(m_GraphicsPath)
+        Dim oldRegion As Region = sender.Region
+        Using m_GraphicsPath As New System.Drawing.Drawing2D.GraphicsPath
+            m_GraphicsPath.AddPolygon(points)
+            sender.Region = New Region(m_GraphicsPath)
+        End Using
+        If oldRegion IsNot Nothing Then oldRegion.Dispose()
     End Sub
     Private Shared Sub ChangControl(ByVal SelFrm As Form, ByVal control As Windows.Forms.Control, ByVal langList As AppInfo.StringList)
         ' Only Panels are searched recursively. Children of any other container are not visited.
