@@ -19,7 +19,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Me.StartTimer = New System.Windows.Forms.Timer()
+        Me.StartTimer = New System.Windows.Forms.Timer(Me.components)
         Me.contextMenuStrip1 = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.helpToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.helpToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
