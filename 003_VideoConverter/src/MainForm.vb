@@ -101,6 +101,8 @@ Partial Public Class MainForm
                 Else
                     res = FuncDLL.GetMediaInfo(fileNamePtr, tempFolderPtr, pMediaInfo, 0)
                 End If
+                Marshal.FreeHGlobal(fileNamePtr)
+                Marshal.FreeHGlobal(tempFolderPtr)
 
                 ' A result of 0 means the probe succeeded. Invoke is synchronous, so items are
                 ' added in the same order as the files.
@@ -124,7 +126,7 @@ Partial Public Class MainForm
         Finally
             ' The progress dialog is closed even when probing throws, so StartAddFiles can return.
             If _frm IsNot Nothing Then
-                _frm.Close()
+                Me.Invoke(New MethodInvoker(AddressOf _frm.Close))
             End If
         End Try
     End Sub
@@ -338,7 +340,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub CopyAudioStreams(ByVal sourceData As StructDLL.MediaInfo, ByVal targetData As StructDLL.MediaInfo)
+    Private Sub CopyAudioStreams(ByVal sourceData As StructDLL.MediaInfo, ByRef targetData As StructDLL.MediaInfo)
         ' A new array of the same length is built and filled entry by entry; a zero-length source
         ' gives a zero-length array.
         targetData.m_AudioStreamInfo = New StructDLL.AudioStremInfo((sourceData.m_AudioStreamInfo.Length) - 1) {}
@@ -403,6 +405,8 @@ Partial Public Class MainForm
         ' The frame is taken 1000000 units (MediaStartPos units) past the item's start. Nothing is
         ' returned on failure, and callers then reuse the parent's thumbnail.
         Dim res As Integer = FuncDLL.GetMediaInfoImg(fileNamePtr, tempFolderPtr, pImagePath, item.ItemConfigInfo.MediaItemInfo.MediaStartPos + 1000000L)
+        Marshal.FreeHGlobal(fileNamePtr)
+        Marshal.FreeHGlobal(tempFolderPtr)
         If res = 0 Then
             Return tempImagePath
         End If
@@ -707,6 +711,7 @@ Partial Public Class MainForm
         While (g.MeasureString(strText, OutPahtTextLab.Font).Width + 20 >= OutPahtTextLab.Width)
             strText = strText.Remove(strText.Length - 5) + "..."
         End While
+        g.Dispose()
         OutPahtTextLab.Text = strText
     End Sub
 
@@ -768,7 +773,7 @@ Partial Public Class MainForm
 
             deleteAllToolStripMenuItem.Enabled = True
             deleteToolStripMenuItem.Enabled = True
-            applyToAllCheck.Enabled = True
+            applyToAllCheck.Enabled = Not mergeFilesCheck.Checked
 
             Dim bHas3D As Boolean = False
             For Each item As PlayListItem In playListView.ItemsList
@@ -1132,6 +1137,7 @@ Partial Public Class MainForm
                     size = g.MeasureString(strText, PlayingFileNameLab.Font)
                     beforelen += 1
                 End While
+                g.Dispose()
                 PlayingFileNameLab.Text = strText
                 Exit Select
             Case VideoPlay.PlayerState.IsPausing
@@ -1228,9 +1234,9 @@ Partial Public Class MainForm
                             Dim sourceData = playListView.ItemsList(id).ItemConfigInfo.MediaItemInfo
 
                             CopyAudioStreams(playListView.ItemsList(id).ItemConfigInfo.MediaItemInfo.Info, sourceData.Info)
-                            ' A new sub item starts at the parent's start plus the span's start,
-                            ' and ends at the span's end time.
-                            sourceData.MediaStartPos += saveTimeItems(indexC).StartTime
+                            ' A new sub item starts at the span's start time and ends at the
+                            ' span's end time.
+                            sourceData.MediaStartPos = saveTimeItems(indexC).StartTime
                             sourceData.MediaEndPos = saveTimeItems(indexC).EndTime
                             item.ItemConfigInfo.MediaItemInfo = sourceData
                             item.ItemConfigInfo.WatermarkSelect = playListView.ItemsList(id).ItemConfigInfo.WatermarkSelect
@@ -1422,7 +1428,7 @@ Partial Public Class MainForm
                         ' in the recent list.
                         If HasSelectedNode(profile.Id) Then
                             GoTo Conti
-                        ElseIf (Not AppInfo.SysSetInfo.SysUserSetInfo.RecentList.Contains(profile.Id)) Then
+                        ElseIf AppInfo.SysSetInfo.SysUserSetInfo.RecentList Is Nothing OrElse (Not AppInfo.SysSetInfo.SysUserSetInfo.RecentList.Contains(profile.Id)) Then
                             Continue For
                         End If
                     End If
@@ -1438,9 +1444,11 @@ Conti:
             ConverterManager.ConvertProFile.SetProfileBoxItems()
 
             'recentlist
-            ConverterManager.ConvertProFile.SetRecentItems(AppInfo.SysSetInfo.SysUserSetInfo.RecentList.ToArray())
-            custmize.Dispose()
+            If AppInfo.SysSetInfo.SysUserSetInfo.RecentList IsNot Nothing Then
+                ConverterManager.ConvertProFile.SetRecentItems(AppInfo.SysSetInfo.SysUserSetInfo.RecentList.ToArray())
+            End If
         End If
+        custmize.Dispose()
     End Sub
 
     ''' <summary>
