@@ -135,7 +135,7 @@ Public Class OptionForm
 
         '换肤
         If AppInfo.SysSetInfo.SysUserSetInfo.SinkArr(Skin_Com.SelectedIndex) <> AppInfo.SysSetInfo.SysUserSetInfo.Options.SkinStr _
-            AndAlso AppInfo.SysSetInfo.SysUserSetInfo.LangArr(Lang_Com.SelectedIndex) <> AppInfo.SysSetInfo.SysUserSetInfo.Options.LangStr Then
+            OrElse AppInfo.SysSetInfo.SysUserSetInfo.LangArr(Lang_Com.SelectedIndex) <> AppInfo.SysSetInfo.SysUserSetInfo.Options.LangStr Then
 
             Dim SkinStr As String = AppInfo.SysSetInfo.SysUserSetInfo.SinkArr(Skin_Com.SelectedIndex)
             Dim LangStr As String = AppInfo.SysSetInfo.SysUserSetInfo.LangArr(Lang_Com.SelectedIndex)
@@ -174,7 +174,11 @@ Public Class OptionForm
 
         '语言
         Dim SinkIndex As Integer = 0
-        Dim Index As Integer = AppInfo.SysSetInfo.SysUserSetInfo.LangArr(SinkIndex).IndexOf(AppInfo.SysSetInfo.SysUserSetInfo.Options.LangStr)
+        Dim Index As Integer = -1
+        For Each LangName As String In AppInfo.SysSetInfo.SysUserSetInfo.LangArr
+            If LangName = AppInfo.SysSetInfo.SysUserSetInfo.Options.LangStr Then Index = SinkIndex : Exit For
+            SinkIndex += 1
+        Next
         Lang_Com.SelectedIndex = Index
 
         '设置图片存储位置
