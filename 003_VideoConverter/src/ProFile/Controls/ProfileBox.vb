@@ -218,6 +218,7 @@ Namespace VideoConverter.ProFile.Controls
             Dim sf As SizeF = g.MeasureString(p, textFont)
             FWeight = CInt(sf.Width)
             FHeight = CInt(sf.Height)
+            g.Dispose()
             ' The bitmap is square, width by width, so the text still fits after the 270-degree
             ' turn about its center. The returned width and height are for the unrotated text.
             bmp = New Bitmap(CInt(sf.Width), CInt(sf.Width))
@@ -227,11 +228,14 @@ Namespace VideoConverter.ProFile.Controls
             graphics2.TranslateTransform(CInt(sf.Width) \ 2, CInt(sf.Width) \ 2)
             graphics2.RotateTransform(270)
             graphics2.TranslateTransform(-CInt(sf.Width) \ 2, -CInt(sf.Width) \ 2)
+            shadowBrush.Dispose()
             shadowBrush = New SolidBrush(Color.Black)
             graphics2.TextRenderingHint = TextRenderingHint.AntiAlias
             graphics2.DrawString(p, textFont, shadowBrush, New PointF(0, 0))
             graphics2.ResetTransform()
             graphics2.Dispose()
+            shadowBrush.Dispose()
+            textFont.Dispose()
             Return bmp
 
         End Function
@@ -363,7 +367,9 @@ Namespace VideoConverter.ProFile.Controls
         End Sub
 
         Private Sub pan_device_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles pan_device.Paint
-            e.Graphics.FillRectangle(New SolidBrush(DeviceLeftColor), New Rectangle(0, 0, Group_pan_left, pan_device.Height))
+            Using leftBrush As New SolidBrush(DeviceLeftColor)
+                e.Graphics.FillRectangle(leftBrush, New Rectangle(0, 0, Group_pan_left, pan_device.Height))
+            End Using
             Dim num As Int32 = 0
             Dim num2 As Int32 = 0
             Dim fBmp As Image = GetFBmp("Device", num, num2)
@@ -371,19 +377,23 @@ Namespace VideoConverter.ProFile.Controls
             ' After rotation, text width is vertical and text height is horizontal. VB gives '-'
             ' higher precedence than '>>', so each expression centers the label: (space - size) /
             ' 2.
-            If num <= pan_format.Height Then e.Graphics.DrawImage(fBmp, New Point(Group_pan_left - num2 >> 1, pan_device.Height - num >> 1))
+            If num <= pan_device.Height Then e.Graphics.DrawImage(fBmp, New Point(Group_pan_left - num2 >> 1, pan_device.Height - num >> 1))
+            fBmp.Dispose()
 
             e.Graphics.DrawLine(_pen_line, New Point(0, 0), New Point(pan_device.Width, 0))
             e.Graphics.DrawLine(_pen_line, New Point(Group_pan_left, 0), New Point(Group_pan_left, pan_device.Height))
         End Sub
 
         Private Sub pan_format_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles pan_format.Paint
-            e.Graphics.FillRectangle(New SolidBrush(FormatLeftColor), New Rectangle(0, 0, Group_pan_left, pan_format.Height))
+            Using leftBrush As New SolidBrush(FormatLeftColor)
+                e.Graphics.FillRectangle(leftBrush, New Rectangle(0, 0, Group_pan_left, pan_format.Height))
+            End Using
             Dim num As Int32 = 0
             Dim num2 As Int32 = 0
             Dim fBmp As Image = GetFBmp("Format", num, num2)
 
             If num <= pan_format.Height Then e.Graphics.DrawImage(fBmp, New Point(Group_pan_left - num2 >> 1, pan_format.Height - num >> 1))
+            fBmp.Dispose()
 
             e.Graphics.DrawLine(_pen_line, New Point(0, 0), New Point(pan_format.Width, 0))
             e.Graphics.DrawLine(_pen_line, New Point(Group_pan_left, 0), New Point(Group_pan_left, pan_format.Height))
