@@ -157,7 +157,11 @@ Public Class ProfileBoxItem
             Return _showDescription
         End Get
         Set(value As Boolean)
-            _showDescription = value
+            If _showDescription <> value Then
+                _showDescription = value
+                OnShowDescriptionChanged(EventArgs.Empty)
+                Invalidate()
+            End If
         End Set
     End Property
 
@@ -194,13 +198,17 @@ Public Class ProfileBoxItem
             If (Me.SelectedImage IsNot Nothing) Then
                 e.Graphics.DrawImage(Me.SelectedImage, 0, 0, Me.Width, Me.Height)
             Else
-                e.Graphics.FillRectangle(New SolidBrush(Me.SelectedColor), e.ClipRectangle)
+                Using br As New SolidBrush(Me.SelectedColor)
+                    e.Graphics.FillRectangle(br, e.ClipRectangle)
+                End Using
             End If
         ElseIf IsMouseOn Then
             If (Me.MouseOnImage IsNot Nothing) Then
                 e.Graphics.DrawImage(Me.MouseOnImage, 0, 0, Me.Width, Me.Height)
             Else
-                e.Graphics.FillRectangle(New SolidBrush(Me.MouseOnColor), e.ClipRectangle)
+                Using br As New SolidBrush(Me.MouseOnColor)
+                    e.Graphics.FillRectangle(br, e.ClipRectangle)
+                End Using
             End If
 
         End If
@@ -225,12 +233,15 @@ Public Class ProfileBoxItem
             Dim titleFont As Font = New Font(Me.Font, Me.Font.Style Or FontStyle.Bold)
             Dim si As Drawing.SizeF = gp.MeasureString(Me.Title, titleFont)
             Dim brush As New SolidBrush(ColorTranslator.FromHtml("#303030"))
-            e.Graphics.DrawString(Me.Title, New Font(Me.Font, Me.Font.Style Or FontStyle.Bold), brush, New Rectangle(_titleLocation, New Size(Me.Width - _titleLocation.X, CInt(si.Height) + 1)))
+            e.Graphics.DrawString(Me.Title, titleFont, brush, New Rectangle(_titleLocation, New Size(Me.Width - _titleLocation.X, CInt(si.Height) + 1)))
             Dim sizef As SizeF = gp.MeasureString(Me.Description, Me.Font)
             ' The description is measured unwrapped and given twice that height. That leaves room
             ' for about two lines, and anything beyond is clipped.
             e.Graphics.DrawString(Me.Description, Me.Font, brush, New RectangleF(_descriptionLocation, New SizeF(Me.Width - _descriptionLocation.X, sizef.Height * 2)))
+            brush.Dispose()
+            titleFont.Dispose()
         End If
+        gp.Dispose()
     End Sub
 
 #End Region
