@@ -20,8 +20,8 @@ Public Class ShowMessage
 #Region "Property"
     Private WriteOnly Property _messageboxbuttons() As MessageBoxButtons
         Set(ByVal value As MessageBoxButtons)
-            ' This sets only the flags. YesNoCancel and any other value leave them as they were,
-            ' which is False on a new form.
+            ' This sets only the flags. Any other value leaves them as they were, which is False
+            ' on a new form.
             Select Case value
                 Case MessageBoxButtons.OK
                     Me.ShowOK = True
@@ -39,6 +39,10 @@ Public Class ShowMessage
                     Me.ShowOK = False
                     Me.ShowCanel = False
                 Case MessageBoxButtons.YesNoCancel
+                    Me.ShowYes = True
+                    Me.ShowNO = True
+                    Me.ShowCanel = True
+                    Me.ShowOK = False
             End Select
         End Set
     End Property
@@ -256,6 +260,9 @@ Public Class ShowMessage
         Public Shared Overloads Function Show(ByVal MessageTitle As String, ByVal MessageBody As String, ByVal pictype As PicType, ByVal messageboxbutton As MessageBoxButtons, Optional ByVal isShowCheckBox As Boolean = False) As DialogResult
             ' Each call builds a fresh form and replaces the cached one, so GetBox returns the
             ' last form shown.
+            If showmsgfrm IsNot Nothing AndAlso Not showmsgfrm.Visible Then
+                showmsgfrm.Dispose()
+            End If
             showmsgfrm = New ShowMessage
             showmsgfrm.ShowCheckBox = isShowCheckBox
             showmsgfrm.textBoxTitle.Text = MessageTitle
