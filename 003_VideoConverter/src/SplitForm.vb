@@ -103,6 +103,7 @@ Public Class SplitForm
 			Do While (gra.MeasureString(Me.TitleLab.Text.Substring(0, Me.TitleLab.Text.Length - [rem]), Me.TitleLab.Font).Width > 130)
 				[rem] = [rem] + 1
 			Loop
+			gra.Dispose()
 
 			Me.TitleLab.Text = Me.TitleLab.Text.Substring(0, Me.TitleLab.Text.Length - [rem]) _
 				& If([rem] > 0, "..", "")
