@@ -127,7 +127,7 @@ Public Class TrimForm
             ' Returns the lowest unused index among all spans of the file, including ones with
             ' IsSave False. If _segment01 and _segment02 exist, this gives _segment03. {0:d2} pads
             ' to two digits, and index 100 and up print three.
-            candidate = String.Format(_items(Me.ImgPreList.SelectedIndex).VideoOutName & "_segment{0:d2}", i)
+            candidate = _items(Me.ImgPreList.SelectedIndex).VideoOutName & String.Format("_segment{0:d2}", i)
             For Each vt As VideoTimespan In _trimInfo(Me.ImgPreList.SelectedIndex).ItemTimespans
                 If vt.OutName = candidate Then
                     flag = True
@@ -158,8 +158,8 @@ Public Class TrimForm
         ' With only one segment left, deleting resets it to the whole media range, so a file never
         ' ends up with no segment.
         If (Me.TrimItemsListView.Count = 1) Then
-            Dim startTime As Long = Me._items(Me.ImgPreList.SelectedIndex).ItemConfigInfo.MediaItemInfo.MediaStartPos
-            Dim endTime As Long = Me._items(Me.ImgPreList.SelectedIndex).ItemConfigInfo.MediaItemInfo.MediaEndPos
+            Dim startTime As Long = 0
+            Dim endTime As Long = Me.TrimItemsListView.MediaLength
             Me.SetTimespan(startTime, endTime)
         Else
             If (Me.TrimItemsListView.Count > 1) Then
@@ -209,6 +209,7 @@ Public Class TrimForm
             Do While g.MeasureString(Me.TitleLab.Text.Substring(0, Me.TitleLab.Text.Length - chopNum), Me.TitleLab.Font).Width > 130
                 chopNum += 1
             Loop
+            g.Dispose()
             Me.TitleLab.Text = Me.TitleLab.Text.Substring(0, Me.TitleLab.Text.Length - chopNum) & If((chopNum > 0), "..", "")
         End If
     End Sub
@@ -516,6 +517,7 @@ Public Class TrimForm
     End Sub
 
     Private Sub TrimForm_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
+        RemoveHandler VideoPlay.VideoPlayer.PlayStateChanged, New EventHandler(AddressOf Me.VideoPlayer_PlayStateChanged)
         VideoPlay.Display()
     End Sub
 
