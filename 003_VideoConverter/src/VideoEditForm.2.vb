@@ -150,7 +150,7 @@ Namespace VideoConverter
         End Sub
 
         Private Sub EffectBox_3d_SelectedValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles EffectBox_3d.SelectedValueChanged
-            If ((Me.ImgPreList.SelectedIndex >= 0) AndAlso (Me.ImgPreList.SelectedIndex < Me._itemOptions.Count)) AndAlso (Not Me.EffectBox.SelectedValue Is Nothing) Then
+            If ((Me.ImgPreList.SelectedIndex >= 0) AndAlso (Me.ImgPreList.SelectedIndex < Me._itemOptions.Count)) AndAlso (Not Me.EffectBox_3d.SelectedValue Is Nothing) Then
                 Dim mi As MediaItem = Me._itemOptions(Me.ImgPreList.SelectedIndex)
                 mi.EffectID_3d = Me.EffectBox_3d.SelectedValue
                 If mi.EffectID_3d <> Effects_3D.Turn_off_3D_Effect Then
