@@ -213,9 +213,9 @@ Partial Public Class VideoEditForm
         Dim fade_out_length As Integer = Fix(VolumeFadeOut_Track.Value / 100)
         ' The track moves in steps of 100 per second, so 1000 is 10 s.
         Dim fade_in_length As Integer = Fix(VolumeFadeIn_Track.Value / 100)
-        ' MaxValue is MediaEndPos - MediaStartPos, set in PlayBtn_Click. Dividing by 1,000,000
+        ' The length is the selected item's MediaEndPos - MediaStartPos. Dividing by 1,000,000
         ' treats it as whole seconds.
-        Dim video_length As Integer = Fix(VideoTrack_TBar.MaxValue / (1000 * 1000))
+        Dim video_length As Integer = Fix((_itemOptions(ImgPreList.SelectedIndex).MediaEndPos - _itemOptions(ImgPreList.SelectedIndex).MediaStartPos) / (1000 * 1000))
         Dim left_len As Integer = video_length - fade_out_length
 
         ' Caps fade-in so that fade-in plus fade-out is at most the clip length in whole seconds.
@@ -241,7 +241,7 @@ Partial Public Class VideoEditForm
         ' Need to forbid fade out and fade in time sum longer than video length 
         Dim fade_out_length As Integer = Fix(VolumeFadeOut_Track.Value / 100)
         Dim fade_in_length As Integer = Fix(VolumeFadeIn_Track.Value / 100)
-        Dim video_length As Integer = Fix(VideoTrack_TBar.MaxValue / (1000 * 1000))
+        Dim video_length As Integer = Fix((_itemOptions(ImgPreList.SelectedIndex).MediaEndPos - _itemOptions(ImgPreList.SelectedIndex).MediaStartPos) / (1000 * 1000))
         Dim left_len As Integer = video_length - fade_in_length
 
         ' Same cap as the fade-in handler, with the two fades swapped.
@@ -354,7 +354,7 @@ Partial Public Class VideoEditForm
         Dim Effects_3ds As FieldInfo() = GetType(Effects_3D).GetFields(BindingFlags.Static Or BindingFlags.Public)
         Dim EffectBox3dArr(0 To Effects_3ds.Length - 1) As NewComboboxItem
         Dim ibox As NewComboboxItem
-        For i = 0 To Effects.Length - 1
+        For i = 0 To Effects_3ds.Length - 1
             ibox = New NewComboboxItem
             ibox.Value = Convert.ToInt32(Effects_3ds(i).GetValue(Nothing))
             ibox.Text = Effects_3ds(i).Name.Replace("_", " ")
