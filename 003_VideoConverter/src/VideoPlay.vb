@@ -414,6 +414,7 @@ Public Class VideoPlay
 
                 Me._mediaItemsArrayNum = mediaItems.Length
                 Dim ArraySize As Integer = Marshal.SizeOf(GetType(MediaItem)) * Me._mediaItemsArrayNum
+                Marshal.FreeHGlobal(Me._pMediaItemsArray)
                 Me._pMediaItemsArray = Marshal.AllocHGlobal(ArraySize)
 
                 For i As Integer = 0 To mediaItems.Length - 1
