@@ -14,10 +14,12 @@ Public Class Form1
         Dim quality As Integer
 
         Control.CheckForIllegalCrossThreadCalls = False
-        src = dlgOpen.FileName
-        dst = dlgSave.FileName
+        Me.Invoke(New MethodInvoker(Sub()
+                                        src = dlgOpen.FileName
+                                        dst = dlgSave.FileName
+                                        quality = TrackBar1.Value * 2
+                                    End Sub))
         ffpmegpath = Application.StartupPath & "\bin\ffmpeg.exe"
-        quality = TrackBar1.Value * 2
 
         args = " -i " & Chr(34) & src & Chr(34) & " -ar 22050 -qscale " & quality & " -y " & Chr(34) & dst & Chr(34)
 
@@ -33,23 +35,25 @@ Public Class Form1
         proc.StartInfo = StartInfo
         proc.Start()
 
-        lblInfo.Text = "Conversion en cours... Veuillez attendre..."
+        Me.Invoke(New MethodInvoker(Sub() lblInfo.Text = "Conversion en cours... Veuillez attendre..."))
         Dim sr As StreamReader = proc.StandardError
-        btnStart.Enabled = False
+        Me.Invoke(New MethodInvoker(Sub() btnStart.Enabled = False))
 
         Do
             If BackgroundWorker1.CancellationPending Then
                 Exit Function
             End If
             line = sr.ReadLine
-            txtProgress.Text = line
-        Loop Until (proc.HasExited = True And line = Nothing) Or line = ""
+            Me.Invoke(New MethodInvoker(Sub() txtProgress.Text = line))
+        Loop Until line Is Nothing
 
-        txtProgress.Text = "Terminé !"
-        lblInfo.Text = "Terminé!"
+        Me.Invoke(New MethodInvoker(Sub()
+                                        txtProgress.Text = "Terminé !"
+                                        lblInfo.Text = "Terminé!"
 
-        MsgBox("Conversion terminée!", MsgBoxStyle.Exclamation)
-        Me.btnStart.Enabled = True
+                                        MsgBox("Conversion terminée!", MsgBoxStyle.Exclamation)
+                                        Me.btnStart.Enabled = True
+                                    End Sub))
         Return 0
     End Function
 
@@ -118,14 +122,18 @@ L0:    End Sub
         Try
             Dim request As Net.WebRequest = Net.WebRequest.Create(link)
             request.Proxy = Net.WebProxy.GetDefaultProxy()
-            Dim ResponseStream As IO.Stream = request.GetResponse.GetResponseStream
-            Dim reader As New System.IO.StreamReader(ResponseStream)
             Dim content As String = ""
-
-            content = reader.ReadToEnd()
+            Using response As Net.WebResponse = request.GetResponse
+                Using ResponseStream As IO.Stream = response.GetResponseStream
+                    Using reader As New System.IO.StreamReader(ResponseStream)
+                        content = reader.ReadToEnd()
+                    End Using
+                End Using
+            End Using
             If Not content.Contains(v) Then
                 If MessageBox.Show("Une nouvelle version est disponible, voulez-vous le télécharger?", "Nouvelle version", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                     WebBrowser1.Navigate("http://updates.example/media/videoconverter/setup-videoConverter-" & content & ".exe")
+                    MessageBox.Show("Maintenant fermer le programme et effectue la mise à jour")
                 End If
             End If
 
@@ -136,7 +144,6 @@ L0:    End Sub
 
     Private Sub BackgroundWorker2_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker2.RunWorkerCompleted
         checkVersion()
-        MessageBox.Show("Maintenant fermer le programme et effectue la mise à jour")
     End Sub
 End Class
 End Namespace
