@@ -142,7 +142,7 @@ namespace VideoConverter.ABTest {
             // Writes over the per-user file that NoRoleAssigned reads first, so later calls return
             // the stored value without parsing the configuration.
             string filePath = PathUntil.CreatUserRoleFilePath(fileName, userRoleFoderName);
-            rule = "a";
+            if (string.IsNullOrEmpty(rule)) rule = defaultRule;
             PathUntil.TxtFileOverwrite(filePath,rule);
             return rule;
         }
