@@ -229,8 +229,12 @@ namespace VideoConverter.ABTest
                 newStream.Write(data, 0, data.Length);
                 newStream.Close();
                 // 获取响应返回数据
-                Console.WriteLine(new System.IO.StreamReader(((HttpWebResponse)httpWebRequest.GetResponse()).GetResponseStream(),
-                    Encoding.GetEncoding("utf-8")).ReadToEnd());
+                using (var response = (HttpWebResponse)httpWebRequest.GetResponse())
+                using (var reader = new System.IO.StreamReader(response.GetResponseStream(),
+                    Encoding.GetEncoding("utf-8")))
+                {
+                    Console.WriteLine(reader.ReadToEnd());
+                }
                 #endregion
             }
             catch (Exception ex)
