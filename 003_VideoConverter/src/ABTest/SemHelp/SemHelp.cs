@@ -124,25 +124,30 @@ namespace VideoConverter.ABTest.SemHelp
             try
             {
                 WebRequest myWebRequest = WebRequest.Create(url);
-                HttpWebResponse response = (HttpWebResponse)myWebRequest.GetResponse();
-                long len = response.ContentLength;
-                Stream netStream = response.GetResponseStream();
-                Stream fileStream = new FileStream(locationPath, FileMode.Create);
-                long totalDownloadedByte = 0;
-                byte[] nbytes = new byte[2048];
-                // Copies the response in 2048-byte chunks until Read returns 0, which marks the
-                // end of the stream.
-                int nReadSize = netStream.Read(nbytes, 0, nbytes.Length);
-                while (nReadSize > 0)
+                string tempPath = locationPath + ".tmp";
+                using (HttpWebResponse response = (HttpWebResponse)myWebRequest.GetResponse())
+                using (Stream netStream = response.GetResponseStream())
+                using (Stream fileStream = new FileStream(tempPath, FileMode.Create))
                 {
-                    totalDownloadedByte = nReadSize + totalDownloadedByte;
-                    fileStream.Write(nbytes, 0, nReadSize);
-                    nReadSize = netStream.Read(nbytes, 0, nbytes.Length);
+                    long len = response.ContentLength;
+                    long totalDownloadedByte = 0;
+                    byte[] nbytes = new byte[2048];
+                    // Copies the response in 2048-byte chunks until Read returns 0, which marks the
+                    // end of the stream.
+                    int nReadSize = netStream.Read(nbytes, 0, nbytes.Length);
+                    while (nReadSize > 0)
+                    {
+                        totalDownloadedByte = nReadSize + totalDownloadedByte;
+                        fileStream.Write(nbytes, 0, nReadSize);
+                        nReadSize = netStream.Read(nbytes, 0, nbytes.Length);
+                    }
+                    // The file stream is closed before the file is read back, so every written byte is
+                    // on disk before ReadAllText runs.
+                    fileStream.Close();
+                    netStream.Close();
                 }
-                // The file stream is closed before the file is read back, so every written byte is
-                // on disk before ReadAllText runs.
-                fileStream.Close();
-                netStream.Close();
+                File.Copy(tempPath, locationPath, true);
+                File.Delete(tempPath);
                 if (File.Exists(locationPath))
                 {
                     string jsonStr = File.ReadAllText(locationPath);
