@@ -195,9 +195,9 @@ namespace VideoConverter.Adorners {
 
             System.Console.WriteLine(Canvas.GetLeft(element) + "  " + Canvas.GetTop(element) + Canvas.GetRight(element) + "  " + Canvas.GetBottom(element));
             // left and top are where the element would sit if its left or top edge followed the
-            // drag. An unset position gives 0, and the change is not added to it.
-            double left = double.IsNaN(Canvas.GetLeft(element)) ? 0 : Canvas.GetLeft(element) + e.HorizontalChange;
-            double top = double.IsNaN(Canvas.GetTop(element)) ? 0 : Canvas.GetTop(element) + e.VerticalChange;
+            // drag. An unset position counts as 0, and the change is added to it.
+            double left = (double.IsNaN(Canvas.GetLeft(element)) ? 0 : Canvas.GetLeft(element)) + e.HorizontalChange;
+            double top = (double.IsNaN(Canvas.GetTop(element)) ? 0 : Canvas.GetTop(element)) + e.VerticalChange;
             // The Tag set in the constructor picks the branch; the handle that raised the event is
             // the sender.
             switch ((MouseLocationEnum)(sender as Thumb).Tag) {
