@@ -42,7 +42,7 @@ internal class TimeClipEditBox : UserControl
 
     private static void TimePropertyChangedCallback(DependencyObject d, DependencyPropertyChangedEventArgs e)
     {
-        if (d is TimeClipEditBox touchableUserControl)
+        if (d is TimeClipEditBox touchableUserControl && e.NewValue != null)
             touchableUserControl.OnTimePropertyChanged(e.NewValue.ToString());
     }
 
@@ -226,7 +226,7 @@ internal class TimeClipEditBox : UserControl
         // TextChanged again, and that second pass finds the text within limits.
         textBox.Text = TextShowLimit(textTemp, index, textBox.CaretIndex);
 
-        if (textBox.Text.Length == textBox.MaxLength)
+        if (textBox.IsKeyboardFocused && textBox.Text.Length == (index <= 4 ? 2 : 3))
         {
             // Forward focus moves two children ahead, skipping the separator; from the millisecond
             // box at index 6 the check fails because there are only seven children.
@@ -258,7 +258,7 @@ internal class TimeClipEditBox : UserControl
                     if (caretIndex <= 2)
                         text = text.Substring(0, 2);
                     else
-                        text = text.Substring(caretIndex - 2, caretIndex - 1);
+                        text = text.Substring(caretIndex - 2, 2);
                 }
             }
             else
