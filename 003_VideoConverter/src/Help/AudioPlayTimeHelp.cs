@@ -80,7 +80,7 @@ namespace VideoConverter.Help
             }
             catch (Exception ex)
             {
-
+                _timer?.Stop();
             }
         }
 
