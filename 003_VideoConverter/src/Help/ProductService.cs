@@ -36,10 +36,15 @@ namespace VideoConverter.Help
         {
             get
             {
-                if (_companyInformationDictionary.ContainsKey(_language))
-                    return _companyInformationDictionary[_language];
+                lock (_companyInformationDictionary)
+                {
+                    TitleModel information;
+                    if (_companyInformationDictionary.TryGetValue(_language, out information))
+                        return information;
 
-                return _companyInformationDictionary["en-US"];
+                    _companyInformationDictionary.TryGetValue("en-US", out information);
+                    return information;
+                }
             }
         }
 
@@ -190,6 +195,8 @@ namespace VideoConverter.Help
         {
             await Task.Run(new Action(() => 
             { 
+              lock (_companyInformationDictionary)
+              {
                 _companyInformationDictionary.Add("zh-CN", new TitleModel("开发者", "产品官网", "邮箱", "电话", "隐私政策", "用户协议", "我们的产品"));
                 _companyInformationDictionary.Add("en-US", new TitleModel("Developer", "Product official website", "Mailbox", "Phone", "Privacy Policy", "User Agreement", "Our products"));
                 _companyInformationDictionary.Add("fr-FR", new TitleModel("Les développeurs", "Site officiel du produit", "Boites aux lettres", "Téléphone", "Politique de confidentialité", "Accord de l'utilisateur", "Nos produits"));
@@ -201,11 +208,21 @@ namespace VideoConverter.Help
                 _companyInformationDictionary.Add("es-ES", new TitleModel("Desarrolladores", "Sitio web oficial del producto", "Buzón", "Teléfono", "Política de privacidad", "Acuerdo del Usuario", "Nuestros productos"));
                 _companyInformationDictionary.Add("ko-KR", new TitleModel("개발자", "제품 공식 웹 사이트", "사서함", "전화", "개인 정보 정책", "사용자 동의", "우리의 제품"));
                 _companyInformationDictionary.Add("th-TH", new TitleModel("นักพัฒนา", "เว็บไซต์อย่างเป็นทางการของผลิตภัณฑ์", "ตู้จดหมาย", "โทรศัพท์", "นโยบายความเป็นส่วนตัว", "ข้อตกลงการใช้", "ผลิตภัณฑ์ของเรา"));
+              }
             }));
+            OnPropertyChanged("Developer");
+            OnPropertyChanged("WebSite");
+            OnPropertyChanged("Email");
+            OnPropertyChanged("Phone");
+            OnPropertyChanged("PrivacyPolicy");
+            OnPropertyChanged("UserAgreement");
+            OnPropertyChanged("OurProducts");
         }
 
         private async void ProductsInitAsync()
         {
+          try
+          {
             await Task.Run(new Action(() => 
             { 
                 // The file must sit beside the executable and hold a JSON array of products. Each
@@ -242,6 +259,11 @@ namespace VideoConverter.Help
                     }));
                 }
             }));
+          }
+          catch (Exception)
+          {
+              // The About page stays usable without the product list.
+          }
         }
 
         /// <summary>
@@ -259,20 +281,20 @@ namespace VideoConverter.Help
         /// <param name="region"></param>
         private void LanguageChangedEventHandler(string region)
         {
-            // Acts only once at least one product is loaded; before then the change is ignored
-            // here. Products loaded later take their language from the setting at load time.
+            // Captions and links always follow the change; products are re-localized only once at
+            // least one is loaded. Products loaded later take their language from the setting at load time.
+            _language = region;
+            OnPropertyChanged("Developer");
+            OnPropertyChanged("WebSite");
+            OnPropertyChanged("Email");
+            OnPropertyChanged("Phone");
+            OnPropertyChanged("PrivacyPolicy");
+            OnPropertyChanged("PrivacyPolicy_Value");
+            OnPropertyChanged("UserAgreement");
+            OnPropertyChanged("UserAgreement_Value");
+            OnPropertyChanged("OurProducts");
             if (ProductsObservableCollection.Count > 0)
             {
-                _language = region;
-                OnPropertyChanged("Developer");
-                OnPropertyChanged("WebSite");
-                OnPropertyChanged("Email");
-                OnPropertyChanged("Phone");
-                OnPropertyChanged("PrivacyPolicy");
-                OnPropertyChanged("PrivacyPolicy_Value");
-                OnPropertyChanged("UserAgreement");
-                OnPropertyChanged("UserAgreement_Value");
-                OnPropertyChanged("OurProducts");
                 // Products are updated in place, not replaced. Their DisplayName and Description
                 // setters raise PropertyChanged, so each bound item refreshes itself.
                 foreach (var product in ProductsObservableCollection)
