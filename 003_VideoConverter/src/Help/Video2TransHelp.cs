@@ -9,6 +9,7 @@ using Torlavex.AppBase;
 using Torlavex.AppBase.Account;
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using System.Windows;
 using VideoConverter.Enums;
@@ -110,10 +111,10 @@ namespace VideoConverter.Help
             // y 0.
             newHeight = (int)(double.Parse(value1) / scanleValue);
             y = (int)(double.Parse(value2) - newHeight) / 2;
-            // When that height exceeds the source height, sizing goes by height instead. For
+            // When that height exceeds the target height, sizing goes by height instead. For
             // 640x480 into 1280x720, newHeight 960 > 480, so h/w = 0.75, newW = 720 / 0.75 = 960,
             // and y = (1280 − 960) / 2 = 160, used as the horizontal pad offset.
-            isCurrentScanleValue = model.VideoWH.Item2 < newHeight;
+            isCurrentScanleValue = double.Parse(value2) < newHeight;
             if (isCurrentScanleValue)
             {
                 scanleValue = h / w;
@@ -210,7 +211,7 @@ namespace VideoConverter.Help
                         // AMV audio is resampled to 22050 Hz with a fixed channel layout and
                         // labelled o179, which the map below selects.
                         aredata = $"[0:1]atrim=start={startTime}ms:end={End}ms,asetpts=PTS-STARTPTS[o119];[o119]aresample=22050,aformat=channel_layouts=4[o179]";
-                        orgArgument = $"\"{part2}{changeSizeArguments}{aredata}\"";
+                        orgArgument = $"\"{part2}{changeSizeArguments}{(changeSizeArguments.EndsWith(";") ? "" : ";")}{aredata}\"";
                     }
                     else
                     {
@@ -275,7 +276,7 @@ namespace VideoConverter.Help
                 }
                 // Non-AMV video chain order: trim, flips, speed, crop into o59, scale and pad into
                 // o119, then the optional watermark into o120.
-                string part42 = $"setpts={speed}*PTS,";
+                string part42 = $"setpts={double.Parse(speed).ToString(CultureInfo.InvariantCulture)}*PTS,";
                 string part52 = $"crop={cropStr}[o59];";
                 if (isCurrentScanleValue)
                 {
