@@ -30,6 +30,7 @@ namespace VideoConverter.WinForms
             InitializeComponent();
             mOFD.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.MyPictures).ToString();
             mOFD.Multiselect = true;
+            mOFD.RestoreDirectory = true;
             mOFD.Title = "Select video file(s)";
 
             // The relative path is resolved against the current working directory.
@@ -140,6 +141,7 @@ namespace VideoConverter.WinForms
                 // Blocks this worker thread, so files are converted one at a time and build always
                 // refers to the running process.
                 build.WaitForExit();
+                build.Dispose();
                 Info("\r\nConverted " + sourceFileName + " to " + convertedFileName + "\r\n");
             }
             build = null;
@@ -168,7 +170,10 @@ namespace VideoConverter.WinForms
                 this.BeginInvoke(new InfoDelegate(Info), message);
                 return;
             }
-            outputWindow.Append(message);
+            lock (mylock)
+            {
+                outputWindow.Append(message);
+            }
             UpdateOutputWindow();
         }
 
@@ -203,15 +208,33 @@ namespace VideoConverter.WinForms
                 {
                     outputWindow.Append(Environment.NewLine + e.Data);
                 }
-                this.BeginInvoke(new MethodInvoker(UpdateOutputWindow));
+                try
+                {
+                    this.BeginInvoke(new MethodInvoker(UpdateOutputWindow));
+                }
+                catch (InvalidOperationException)
+                {
+                }
             }
         }
 
         private void VideoConverter_FormClosing(object sender, FormClosingEventArgs e)
         {
             mClosing = true;
-            if(build!=null)
-            build.Kill();
+            System.Diagnostics.Process running = build;
+            if(running!=null)
+            {
+                try
+                {
+                    running.Kill();
+                }
+                catch (InvalidOperationException)
+                {
+                }
+                catch (System.ComponentModel.Win32Exception)
+                {
+                }
+            }
         }
 
     }
