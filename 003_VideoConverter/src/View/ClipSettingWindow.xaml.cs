@@ -212,7 +212,7 @@ namespace VideoConverter.View
 
         private void TextBox_PreviewTextInput(object sender, TextCompositionEventArgs e)
         {
-            if(Clipboard.GetText().Length>0)
+            if(!IsNumericInput(e.Text) && e.Text != ":" && e.Text != ".")
             {
                 e.Handled = true;
             }
@@ -564,9 +564,7 @@ namespace VideoConverter.View
                     IsDragOver = true;
                     if (sender == bottom_left_image)
                     {
-                        // Stores where inside the marker the press landed; the right marker keeps
-                        // its track x instead.
-                        bottom_left_image_point = e.GetPosition(bottom_left_image);
+                        // The stored track x is kept, as for the right marker.
                         bottom_left_image.CaptureMouse();
                     }
                     else if (sender == bottom_right_image)
@@ -575,7 +573,6 @@ namespace VideoConverter.View
                     }
                     else
                     {
-                        top_image_point = e.GetPosition(top_slider_image);
                         top_slider_image.CaptureMouse();
                     }
                 }
@@ -975,9 +972,9 @@ namespace VideoConverter.View
             rect = new RECT { Left = 100, Right = 100, Top = 100, Bottom = 100 };
             GetWindowRect(ffplayWindowHandle, out rect);
             SetForegroundWindow(ffplayWindowHandle);
-            // x goes in the low 16 bits and y in the high 16 bits; a rect of 100..720 by 50..400
-            // gives x 410 and y 225.
-            int lparam = ((rect.Left + rect.Right) / 2) | (((rect.Top + rect.Bottom) / 2) << 16);
+            // x goes in the low 16 bits and y in the high 16 bits, relative to the window; a rect
+            // of 100..720 by 50..400 gives x 310 and y 175.
+            int lparam = ((rect.Right - rect.Left) / 2) | (((rect.Bottom - rect.Top) / 2) << 16);
 
             // wParam 1 marks the left button as held during the press message.
             PostMessage(ffplayWindowHandle, WM_LBUTTONDOWN, 1, lparam);
@@ -995,8 +992,8 @@ namespace VideoConverter.View
             {
                 FFmpeg.Util.FFplayAudioUtil.FFplayDelegate -= ShowAudio;
                 FFmpeg.Util.FFplayAudioUtil.PlayProgressDelegate -= AudioPlayProgress;
-                ffplayWindowHandle = IntPtr.Zero;
                 WindowStyleSetter.ReleaseHandle(ffplayWindowHandle);
+                ffplayWindowHandle = IntPtr.Zero;
             }
             catch (Exception ex)
             {
@@ -1273,7 +1270,7 @@ namespace VideoConverter.View
                 Console.WriteLine("此时的距离右" + bottom_right_image_point.X.ToString());
                 Bottom_right_Image_X = string.Format($"{bottom_right_image_point.X},30,18,0");
                 Mask_right_X = (610 - bottom_right_image_point.X).ToString();
-                timeTextBox.Text = timeString;
+                endTimeTextBox.Text = TimeSpan.FromSeconds(((AudioClipViewModel)DataContext).MediaFileModel.Duration.TotalSeconds).ToString(@"hh\:mm\:ss\.fff");
             }
         }
 
@@ -1297,6 +1294,8 @@ namespace VideoConverter.View
                 Bottom_left_Image_X = string.Format($"{bottom_left_image_point.X},30,18,0");
                 Mask_left_X = bottom_left_image_point.X.ToString();
                 SetTop_Image(items);
+                timeTextBox.Text = timeString;
+                endTimeTextBox.Text = TimeSpan.FromSeconds(((AudioClipViewModel)DataContext).MediaFileModel.Duration.TotalSeconds).ToString(@"hh\:mm\:ss\.fff");
                 bottom_right_image_point.X = 610;
                 Console.WriteLine("此时的距离右" + bottom_right_image_point.X.ToString());
                 Bottom_right_Image_X = string.Format($"{bottom_right_image_point.X},30,18,0");
@@ -1307,7 +1306,7 @@ namespace VideoConverter.View
                 bottom_right_image_point.X = items + 10;
                 Bottom_right_Image_X = string.Format($"{bottom_right_image_point.X},30,18,0");
                 Mask_right_X = (610 - bottom_right_image_point.X).ToString();
-                SetTop_Image(items-10);
+                SetTop_Image(items);
             }
         }
 
