@@ -797,7 +797,7 @@ namespace VideoConverter.View
                 {
                     // A zero or negative offset resets to the very start. An offset within 10 px
                     // of the end margin is pulled back to that margin minus 10, and the text is
-                    // rebuilt from offsetX * TimeScale seconds.
+                    // rebuilt from offsetX * TimeScale milliseconds.
                     if (offsetX <= 0)
                     {
                         offsetX = 0;
@@ -807,7 +807,7 @@ namespace VideoConverter.View
                     if (offsetX + 10 >= Bottom_right_Image_X.Left)
                     {
                         offsetX = (Bottom_right_Image_X.Left - 10);
-                        var curTime = TimeSpan.FromSeconds(offsetX * TimeScale);
+                        var curTime = TimeSpan.FromMilliseconds(offsetX * TimeScale);
                         ToSetStr = curTime.ToString(@"hh\:mm\:ss\.fff");
                     }
                     _previousText = ToSetStr;
@@ -827,7 +827,7 @@ namespace VideoConverter.View
                     if (offsetX - 10 <= Bottom_left_Image_X.Left)
                     {
                         offsetX = (Bottom_left_Image_X.Left + 10);
-                        var setSliderTime = TimeSpan.FromSeconds(offsetX * TimeScale);
+                        var setSliderTime = TimeSpan.FromMilliseconds(offsetX * TimeScale);
                         ToSetStr = setSliderTime.ToString(@"hh\:mm\:ss\.fff");
                     }
                     _previousEndText = ToSetStr;
@@ -1117,7 +1117,7 @@ namespace VideoConverter.View
                         // check is made.
                         int num1 = InsertDigit(res, e.Text, textBox.CaretIndex);
 
-                        e.Handled = !model.VerifyInputHeigth(num1);
+                        e.Handled = e.Handled || !model.VerifyInputHeigth(num1);
                     }
                 }
             }
@@ -1196,9 +1196,13 @@ namespace VideoConverter.View
                 var model = DataContext as GifSettingViewModel;
                 if (model != null)
                 {
-                    // Sends both resolution values when either box loses focus; both boxes must
-                    // hold digits, because int.Parse throws FormatException on an empty box.
-                    model.ResolutionUpData(int.Parse(resolutionWTextBox.Text), int.Parse(resolutionHTextBox.Text));
+                    // Sends both resolution values when either box loses focus; nothing is sent
+                    // unless both boxes hold numbers.
+                    if (int.TryParse(resolutionWTextBox.Text, out var resW) &&
+                        int.TryParse(resolutionHTextBox.Text, out var resH))
+                    {
+                        model.ResolutionUpData(resW, resH);
+                    }
                 }
             }
         }
