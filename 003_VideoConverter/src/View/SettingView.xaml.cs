@@ -27,6 +27,7 @@ namespace VideoConverter.View
         {
             InitializeComponent();
             this.Loaded += SettingPage_Loaded;
+            this.Unloaded += SettingPage_Unloaded;
             LanguageHelper.LanguageEvent += LanguageHelper_LanguageEvent;
         }
 
@@ -58,7 +59,14 @@ namespace VideoConverter.View
                 //加载界面中的语言
                 LoadLanguage();
             }), System.Windows.Threading.DispatcherPriority.Loaded);
+            LanguageHelper.LanguageEvent -= LanguageHelper_LanguageEvent;
+            LanguageHelper.LanguageEvent += LanguageHelper_LanguageEvent;
             LanguageHelper_LanguageEvent();
+        }
+
+        private void SettingPage_Unloaded(object sender, RoutedEventArgs e)
+        {
+            LanguageHelper.LanguageEvent -= LanguageHelper_LanguageEvent;
         }
 
 
