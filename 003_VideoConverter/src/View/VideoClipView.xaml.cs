@@ -49,8 +49,8 @@ namespace VideoConverter.View
              "0,0,18,0"));
 
         /// <summary>
-        /// Position inside the start marker where the press landed; every move adds its X to the
-        /// cursor position.
+        /// Position inside the start marker where the press landed; every move subtracts its X from
+        /// the cursor position.
         /// </summary>
         private System.Windows.Point bottom_left_image_point = new System.Windows.Point(0, 0);
         /// <summary>
@@ -166,7 +166,7 @@ namespace VideoConverter.View
                 double leftpoint;
                 if (sender == bottom_left_image)
                 {
-                    leftpoint = point.X + bottom_left_image_point.X; // find displacement and add to original left of the image
+                    leftpoint = point.X - bottom_left_image_point.X; // find displacement and add to original left of the image
                 }
                 else if (sender == bottom_right_image)
                 {
@@ -175,11 +175,11 @@ namespace VideoConverter.View
                 }
                 else
                 {
-                    leftpoint = point.X + top_image_point.X; // find displacement and add to original left of the image
+                    leftpoint = point.X - top_image_point.X; // find displacement and add to original left of the image
                 }
 
-                // Example for the start marker: cursor X 300 plus a grab offset of 4 gives 304,
-                // which passes both limits and is sent as 304 / 6 ≈ 50.7 percent.
+                // Example for the start marker: cursor X 300 minus a grab offset of 4 gives 296,
+                // which passes both limits and is sent as 296 / 6 ≈ 49.3 percent.
                 if (sender == bottom_left_image)
                 {
                     if (leftpoint <= 0)
@@ -405,8 +405,8 @@ namespace VideoConverter.View
 
 
         /// <summary>
-        /// A time within the duration becomes a percentage and seeks. The marker and mask move only
-        /// for offsets strictly between 0 and 600; at either end they keep their old values. A
+        /// A time within the duration becomes a percentage and seeks. The offset is clamped to
+        /// 0–600 and the marker and mask move to it. A
         /// later time resets EndTime to the full duration.
         /// </summary>
         private void TbEndTime_InputCompletedEvent(object sender, string e)
@@ -426,7 +426,7 @@ namespace VideoConverter.View
                 {
                     left = 600;
                 }
-                else
+
                 {
 
                     Bottom_right_Image_X = new Thickness(left + 8, 0, 0, 0); // reset the left value
