@@ -51,6 +51,7 @@ namespace VideoConverter.ViewModel
             (window.DataContext as AudioClipViewModel).MediaFileModel = model;
             AudioClipViewModel.ConfigDelegate += ClipModel_ConfigDelegate;
             window.ShowDialog();
+            AudioClipViewModel.ConfigDelegate -= ClipModel_ConfigDelegate;
         }
         private void ClipModel_ConfigDelegate(string start, string end, double fps, MediaFileModel mediaFileModel)
         {
