@@ -328,9 +328,9 @@ namespace VideoConverter.ViewModel
                     // On a null probe result the row stays in the list but never reaches
                     // LoadingSuccess and gets no duration or clip.
                     FFmpeg.Util.AudioInfo audioInfo = await FFmpeg.Util.FFmpegUtil.GetAudioInfo(item);
-                    if (audioInfo != null)
+                    MediaFileModel file = MediaFiles.FirstOrDefault(x => x.FileGuid == model.FileGuid);
+                    if (audioInfo != null && file != null)
                     {
-                        MediaFileModel file = MediaFiles.FirstOrDefault(x => x.FileGuid == model.FileGuid);
                         file.Resolution = null;
                         file.Duration = audioInfo.Duration;
                         VideoClipInfo clipInfo = new VideoClipInfo
@@ -717,9 +717,9 @@ namespace VideoConverter.ViewModel
                     {
 
                         FFmpeg.Util.AudioInfo audioInfo = await FFmpeg.Util.FFmpegUtil.GetAudioInfo(item);
-                        if (audioInfo != null)
+                        MediaFileModel file = MediaFiles.FirstOrDefault(x => x.FileGuid == model.FileGuid);
+                        if (audioInfo != null && file != null)
                         {
-                            MediaFileModel file = MediaFiles.FirstOrDefault(x => x.FileGuid == model.FileGuid);
                             file.Resolution = null;
                             file.Duration = audioInfo.Duration;
                             VideoClipInfo clipInfo = new VideoClipInfo
@@ -1266,7 +1266,7 @@ namespace VideoConverter.ViewModel
                 case ConvertType.VideoToAddWater:
                     return "";
                 case ConvertType.PictureToConvert:
-                    return "All Files|*.jepg;*.jpe;*.jpg;*.png;*.psd;*.tiff;*.bmp;*.odd;*.eps;*.ico";
+                    return "All Files|*.jpeg;*.jpe;*.jpg;*.png;*.psd;*.tiff;*.bmp;*.odd;*.eps;*.ico";
                 default:
                     return "";
             }
@@ -1309,7 +1309,7 @@ namespace VideoConverter.ViewModel
                 case ConvertType.VideoToAddWater:
                     break;
                 case ConvertType.PictureToConvert:
-                    if (".jepg;*.jpe;*.jpg;*.png;*.psd;*.tiff;*.bmp;*.odd;*.eps;*.ico".Contains(format))
+                    if (".jpeg;*.jpe;*.jpg;*.png;*.psd;*.tiff;*.bmp;*.odd;*.eps;*.ico".Contains(format))
                     {
                         return true;
                     }
