@@ -205,7 +205,7 @@ namespace VideoConverter.ViewModel
             // is the dictionary built where the timer was created.
             Dictionary<string, string> param = (Dictionary<string, string>)parameter;
 
-            foreach (var item in MediaFiles)
+            foreach (var item in MediaFiles.ToList())
             {
                 var ID = param["ID"];
                 // Files are matched by FilePath, so if two entries share a path, each timer
