@@ -254,8 +254,8 @@ namespace VideoConverter.ViewModel
                         break;
                     //1:1
                     case VideoSizeRatio.OneByOne:
-                        videoRenderWidth = clipVideoRect.Width;
-                        videoRenderHeigth = clipVideoRect.Width;
+                        videoRenderWidth = Math.Min(clipVideoRect.Width, clipVideoRect.Height);
+                        videoRenderHeigth = Math.Min(clipVideoRect.Width, clipVideoRect.Height);
                         break;
                 }
                 // The origin is kept, and assigning through the property recomputes RealRect
