@@ -310,7 +310,13 @@ namespace VideoConverter.ViewModel
                         // Input and output info start from the probed values, so an untouched row
                         // compresses with its own resolution, frame rate and sample rate.
                         file.CompressFileInputInfo = CompressFileInfo;
-                        file.CompressFileOutInfo = CompressFileInfo;
+                        file.CompressFileOutInfo = new CompressFileInfo()
+                        {
+                            FrameRate = info.FrameRate,
+                            SamplingRate = info.SamplingRate,
+                            Resolution = info.Resolution,
+                            Foramt = file.FileFormat,
+                        };
                         file.LoadFileState=Enums.LoadFileState.LoadingSuccess;
                     }
                 }
@@ -443,11 +449,12 @@ namespace VideoConverter.ViewModel
         /// <summary>
         /// Builds the FFmpeg arguments in a fixed order (inputs, watermark and time cap, bitrate,
         /// size, frame rate, sample rate, quality fallback, output) and awaits the run. It returns
-        /// the output path, or null when the row is null or its source file no longer exists.
+        /// the output path, or null when the row is null, has no output info, or its source file
+        /// no longer exists.
         /// </summary>
         async Task<string> VideoCompress(VideoCompressFileModel model)
         {
-            if (model != null && File.Exists(model.FilePath))
+            if (model != null && model.CompressFileOutInfo != null && File.Exists(model.FilePath))
             {
                 // -progress pipe:1 makes FFmpeg write progress records to standard output, and
                 // -loglevel warning keeps the rest of the output short.
@@ -722,8 +729,8 @@ namespace VideoConverter.ViewModel
                 }
             }
             await Task.WhenAll(tasks);
-            // The summary shows only when every listed row, checked or not, ended as completed.
-            if (MediaFiles.ToList().All(x => x.ConvertState == Enums.ConvertState.ConvertCompleted))
+            // The summary shows once every checked row has ended as completed or failed.
+            if (tasks.Count > 0 && MediaFiles.ToList().Where(x => x.IsChecked == true).All(x => x.ConvertState == Enums.ConvertState.ConvertCompleted || x.ConvertState == Enums.ConvertState.ConvertFail))
             {
                 FinishTip(TargetOutPath);
             }
