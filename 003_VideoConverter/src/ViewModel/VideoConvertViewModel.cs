@@ -1137,13 +1137,13 @@ namespace VideoConverter.ViewModel
                 }
 
                 await Task.WhenAll(tasks);
-                // The finish tip appears only if every listed row, checked or not, ended as
-                // completed.
-                if (MediaFiles.ToList().All(x => x.ConvertState == ConvertState.ConvertCompleted))
+                // The finish tip appears once every checked row has ended as completed or
+                // failed.
+                if (tasks.Count > 0 && MediaFiles.ToList().Where(x => x.IsChecked).All(x => x.ConvertState == ConvertState.ConvertCompleted || x.ConvertState == ConvertState.ConvertFail))
                 {
                     IEnumerable<MediaFileModel> completeds = MediaFiles.ToList().Where(x => x.ConvertState == ConvertState.ConvertCompleted).ToList();
                     // With more than one completed file the output folder is offered. With exactly
-                    // one, that file's path is offered.
+                    // one, that file's path is offered, and with none the output folder.
                     if (completeds.Count() > 1)
                     {
                         FinishTip(TargetOutPath);
@@ -1151,8 +1151,8 @@ namespace VideoConverter.ViewModel
                     else
                     {
                         IEnumerable<MediaFileModel> completed = MediaFiles.ToList().Where(x => x.ConvertState == ConvertState.ConvertCompleted).ToList();
-                        var First = completed.First();
-                        FinishTip(First.TransFileExportPath);
+                        var First = completed.FirstOrDefault();
+                        FinishTip(First?.TransFileExportPath ?? TargetOutPath);
                     }
                 }
             }
@@ -1275,6 +1275,11 @@ namespace VideoConverter.ViewModel
             }
             else
             {
+                // A run stopped by the user is back in waiting and keeps that state.
+                if (mediaFile.ConvertState == ConvertState.WaitingConvert)
+                {
+                    return;
+                }
                 // A non-zero exit still counts as success when the output exists and is larger
                 // than 1024 bytes.
                 if (File.Exists(mediaFile.TransFileExportPath) && new FileInfo(mediaFile.TransFileExportPath).Length > 1024)
