@@ -143,8 +143,9 @@ namespace VideoConverter.ViewModel
                     }
                 }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                ToastHelper.ShowMessage(ex.Message);
             }
         }
     }
