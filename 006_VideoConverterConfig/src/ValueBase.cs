@@ -64,6 +64,16 @@ namespace VideoConverterConfig
             }
             catch (Exception e)
             {
+                if (setting == null)
+                {
+                    setting = new Setting()
+                    {
+                        ProjectFileFolder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "VideoConverter"),
+                        OutputFolder = Environment.GetFolderPath(Environment.SpecialFolder.Desktop),
+                        UseThe = 0,
+                        Language = CultureInfo.CurrentCulture.TwoLetterISOLanguageName
+                    };
+                }
 
             }
         }
