@@ -17,6 +17,7 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.Diagnostics;
+using System.Globalization;
 using System.IO;
 using System.Linq;
 using VideoConverter.FFmpeg.Util;
@@ -561,8 +562,8 @@ namespace VideoConverter.ViewModel
                                 // Random seeded with the hash of FileGuid plus a. The same seed
                                 // gives the same number, so the concat list below can rebuild the
                                 // same labels.
-                                filter_complex += $"[{index}:a]atrim=start={beginTime}ms:end={endTime}ms,asetpts=PTS-STARTPTS,atempo={fm.ClipInfo.Speed},atempo=1.0,volume=" + 
-                                    $"{fm.ClipInfo.Volume / 100d}[o{new Random((fm.FileGuid + "a").GetHashCode()).Next(1000, 5000)}];";
+                                filter_complex += $"[{index}:a]atrim=start={beginTime}ms:end={endTime}ms,asetpts=PTS-STARTPTS,atempo={fm.ClipInfo.Speed.ToString(CultureInfo.InvariantCulture)},atempo=1.0,volume=" + 
+                                    $"{(fm.ClipInfo.Volume / 100d).ToString(CultureInfo.InvariantCulture)}[o{new Random((fm.FileGuid + "a").GetHashCode()).Next(1000, 5000)}];";
                             }
                             else
                             {
@@ -599,8 +600,8 @@ namespace VideoConverter.ViewModel
                                 var endTime = fm.ClipInfo.EndTime.TotalMilliseconds;
 
                                 var concatName = $"[o{new Random((fm.FileGuid + "a").GetHashCode()).Next(1000, 5000)}]";
-                                filter_complex += $"[{index}:a]atrim=start={beginTime}ms:end={endTime}ms,asetpts=PTS-STARTPTS,atempo={fm.ClipInfo.Speed},atempo=1.0,volume=" +
-                                    $"{fm.ClipInfo.Volume / 100d}{concatName};";
+                                filter_complex += $"[{index}:a]atrim=start={beginTime}ms:end={endTime}ms,asetpts=PTS-STARTPTS,atempo={fm.ClipInfo.Speed.ToString(CultureInfo.InvariantCulture)},atempo=1.0,volume=" +
+                                    $"{(fm.ClipInfo.Volume / 100d).ToString(CultureInfo.InvariantCulture)}{concatName};";
                                 concatstr += concatName;
                             }
                             else
@@ -665,7 +666,7 @@ namespace VideoConverter.ViewModel
                                         //if it's within the limit
                                         endTime = fm.ClipInfo.EndTime.TotalMilliseconds;
                                     }
-                                    filter_complex += $"[{index}:v]trim=start={beginTime}ms:end={endTime}ms,setpts=PTS-STARTPTS,setpts={1 / fm.ClipInfo.Speed}*PTS,";
+                                    filter_complex += $"[{index}:v]trim=start={beginTime}ms:end={endTime}ms,setpts=PTS-STARTPTS,setpts={(1 / fm.ClipInfo.Speed).ToString(CultureInfo.InvariantCulture)}*PTS,";
                                 }
                                 else
                                 {
@@ -681,7 +682,7 @@ namespace VideoConverter.ViewModel
                                     //The starting time can be obtained from  fm.ClipInfo.StartTime.TotalMilliseconds;
                                     beginTime = fm.ClipInfo.StartTime.TotalMilliseconds;
                                     endTime = fm.ClipInfo.EndTime.TotalMilliseconds;
-                                    filter_complex += $"[{index}:v]trim=start={beginTime}ms:end={endTime}ms,setpts=PTS-STARTPTS,setpts={1 / fm.ClipInfo.Speed}*PTS,";
+                                    filter_complex += $"[{index}:v]trim=start={beginTime}ms:end={endTime}ms,setpts=PTS-STARTPTS,setpts={(1 / fm.ClipInfo.Speed).ToString(CultureInfo.InvariantCulture)}*PTS,";
 
                                     // Flip filters join the same chain right after the speed
                                     // change, each followed by a comma for the next filter.
