@@ -142,6 +142,8 @@ namespace VideoConverter.WinForms
                 // refers to the running process.
                 build.WaitForExit();
                 build.Dispose();
+                if (mClosing)
+                    return;
                 Info("\r\nConverted " + sourceFileName + " to " + convertedFileName + "\r\n");
             }
             build = null;
