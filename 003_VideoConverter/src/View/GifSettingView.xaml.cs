@@ -548,7 +548,7 @@ namespace VideoConverter.View
         /// <summary>
         /// Moves the dragged image along the track. The pointer X is read relative to
         /// bdProgressBar, the 300-pixel track, so positions stay in track pixels wherever the image
-        /// has moved; the grab offset is added for the start and top images.
+        /// has moved; the grab offset is subtracted for the start and top images.
         /// </summary>
         private void bottom_left_image_MouseMove(object sender, MouseEventArgs e)
         {
@@ -565,7 +565,7 @@ namespace VideoConverter.View
                 double offsetX;
                 if (sender == bottom_left_image)
                 {
-                    offsetX = position.X + bottom_left_image_point.X;
+                    offsetX = position.X - bottom_left_image_point.X;
                 }
                 else if (sender == bottom_right_image)
                 {
@@ -574,7 +574,7 @@ namespace VideoConverter.View
                 }
                 else
                 {
-                    offsetX = position.X + top_image_point.X;
+                    offsetX = position.X - top_image_point.X;
                 }
 
                 if (sender == bottom_left_image)
