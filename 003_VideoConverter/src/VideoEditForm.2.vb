@@ -98,6 +98,8 @@ Namespace VideoConverter
         End Sub
 
         Private Sub AdjustmentForm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+            RemoveHandler VideoPlay.VideoPlayer.PlayStateChanged, AddressOf VideoPlayer_PlayStateChanged
+            RemoveHandler VideoTrack_TBar.ValueChanged, AddressOf PlayProgress_ValueChanged
             VideoPlay.Display()
         End Sub
 
