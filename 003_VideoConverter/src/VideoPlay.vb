@@ -98,6 +98,7 @@ Public Class VideoPlay
     Public Shared Sub Display()
         If _videoPlayer IsNot Nothing Then
             _videoPlayer.StopPlay()
+            If _videoPlayer.PlayProgress IsNot Nothing Then RemoveHandler _videoPlayer.PlayProgress.DragValueChanged, AddressOf _videoPlayer.VideoTrack_TBar_DragValueChanged
             _videoPlayer = Nothing
         End If
     End Sub
