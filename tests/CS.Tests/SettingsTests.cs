@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Reflection;
 using Microsoft.Win32;
 using VideoConverterConfig;
 using Xunit;
@@ -70,6 +71,21 @@ namespace CS.Tests
             Assert.False(string.IsNullOrEmpty(ValueBase.OutputFolder));
             Assert.NotNull(ValueBase.Language);
             Assert.Contains("<OutputFolder>", File.ReadAllText(file));
+        }
+
+        [Fact]
+        public void LoadData_OfAnUnreadableFile_StartsWithDefaults()
+        {
+            var file = NewConfigHome();
+            Directory.CreateDirectory(Path.GetDirectoryName(file));
+            File.WriteAllText(file, "not a settings file");
+            // as at the program's start, before any settings were read
+            typeof(ValueBase).GetField("setting", BindingFlags.NonPublic | BindingFlags.Static).SetValue(null, null);
+
+            ValueBase.LoadData();
+
+            Assert.Equal(Path.GetDirectoryName(file), ValueBase.ProjectFileFolder);
+            Assert.NotNull(ValueBase.Language);
         }
 
         [Fact]

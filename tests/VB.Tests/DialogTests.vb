@@ -85,6 +85,18 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub TrimSegments_OfANameWithBraces_AreAdded()
+        _s.Run(_s.Drop(1, Media.Video("trim{1}.mp4", 4)),
+               Opening("TrimBtn"),
+               OnDialog(Of TrimForm)(
+                   Sub(trim)
+                       Press(trim, "AddClipBtn")
+                       Assert.Equal(2, Find(Of TrimListView)(trim, "TrimItemsListView").Count)
+                       Press(trim, "ExitBtn")
+                   End Sub))
+    End Sub
+
+    <Fact>
     Public Sub Split_ByNumber_CutsTheOutputIntoThatManyEqualParts()
         _s.Run({_s.Drop(1, Media.Video("split12.mp4", 12)),
                 Opening("SplitBtn"),

@@ -4,6 +4,7 @@
 // The account stand-in is not VIP, so the trial's watermark and length limits apply.
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -111,6 +112,19 @@ namespace WPF.Tests
             Assert.InRange(Duration(probe), 1.8, 2.2);
             Assert.NotEmpty(progress);
             Assert.InRange(progress[progress.Count - 1].TotalSeconds, 1.5, 2.2);
+        }
+
+        [Fact]
+        public void VideoConvert_ToAWiderSize_KeepsThePicturesShapeBetweenBars()
+        {
+            MediaFileModel model = Loaded(Video(2), "MP4", "320x180");
+            model.ClipInfo = null;
+            string outPath = Path.Combine(Out, "wider.mp4");
+            string arguments = Video2TransHelp.VideoTransToArgumentString(model, outPath);
+
+            Assert.Contains("scale=w=240:h=180,pad=320:180:40:0", arguments);
+            Assert.Equal(0, Run(arguments + $" \"{outPath}\" -y", outPath));
+            Assert.Equal(320, (int)Stream(Probe(outPath), "video")["width"]);
         }
 
         /// <summary>
@@ -384,6 +398,16 @@ namespace WPF.Tests
             var probe = Probe(outPath);
             Assert.InRange(Duration(probe), 0.9, 1.2);
             Assert.Equal(160, (int)Stream(probe, "video")["width"]);
+
+            // a faster clip under a culture that writes a decimal comma
+            video.ClipInfo = new VideoClipInfo { StartTime = TimeSpan.Zero, EndTime = TimeSpan.FromSeconds(2), Speed = 2, ClipRect = new Rect(0, 0, 320, 240) };
+            CultureInfo culture = CultureInfo.CurrentCulture;
+            CultureInfo.CurrentCulture = new CultureInfo("de-DE");
+            string arguments;
+            try { arguments = Video2TransHelp.VideoTransToArgumentString(video, outPath); }
+            finally { CultureInfo.CurrentCulture = culture; }
+            Assert.Contains("setpts=0.5*PTS", arguments);
+            Assert.Equal(0, Run(arguments + $" \"{outPath}\" -y", outPath));
         }
     }
 }
