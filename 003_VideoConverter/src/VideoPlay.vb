@@ -98,6 +98,7 @@ Public Class VideoPlay
     Public Shared Sub Display()
         If _videoPlayer IsNot Nothing Then
             _videoPlayer.StopPlay()
+            If _videoPlayer.PlayProgress IsNot Nothing Then RemoveHandler _videoPlayer.PlayProgress.DragValueChanged, AddressOf _videoPlayer.VideoTrack_TBar_DragValueChanged
             _videoPlayer = Nothing
         End If
     End Sub
@@ -414,6 +415,7 @@ Public Class VideoPlay
 
                 Me._mediaItemsArrayNum = mediaItems.Length
                 Dim ArraySize As Integer = Marshal.SizeOf(GetType(MediaItem)) * Me._mediaItemsArrayNum
+                Marshal.FreeHGlobal(Me._pMediaItemsArray)
                 Me._pMediaItemsArray = Marshal.AllocHGlobal(ArraySize)
 
                 For i As Integer = 0 To mediaItems.Length - 1
