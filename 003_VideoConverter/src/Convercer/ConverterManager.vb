@@ -257,11 +257,11 @@ Namespace VideoConverter.Convercer
 
                                 ' Sub convert process and restore operation of conversion control thread
                                 If iReturn <> 0 Then
-                                    FuncDLL.SendMessage(tempItem.Handle, 2026, 5, IntPtr.Zero)
+                                    FuncDLL.SendMessage(tempItem.Handle, PlayListItem.MSG_CONVERTER_CHANGE, ConvertStates.FAILED, IntPtr.Zero)
                                     tempItem.StopBtn.Enabled = True
                                     FunctionIdens = 2
                                 Else
-                                    FuncDLL.SendMessage(tempItem.Handle, 2026, 2, IntPtr.Zero)
+                                    FuncDLL.SendMessage(tempItem.Handle, PlayListItem.MSG_CONVERTER_CHANGE, ConvertStates.CONVERTING, IntPtr.Zero)
                                     tempItem.StopBtn.Enabled = True
                                 End If
                             Else
