@@ -481,7 +481,7 @@ static void video_chain(FILE *g, args_t *a, int *inputs, const MediaItem *it, co
         fprintf(g, ",hflip");
     if (it->RotateFlip_Y)
         fprintf(g, ",vflip");
-    /* The clockwise button adds 270 and the anticlockwise one 90 (VideoEditForm.2.vb). */
+    /* The clockwise button adds 270 and the anticlockwise one 90 (VideoEditForm.Effects.vb). */
     if (angle == 90)
         fprintf(g, ",transpose=cclock");
     else if (angle == 180)
