@@ -1,5 +1,5 @@
 // Example: does the caller's part for two libraries that the programs don't call. It reports to
-// 005's analytics helper, then runs 002's buy view models as the vendor's pay SDK would when it
+// BrabeRio's analytics helper, then runs MelreTixViewModel's buy view models as the vendor's pay SDK would when it
 // opens its buy windows, on goods that it puts into the billing stand-in here. Paying is left out:
 // every purchase path hands a WPF Window on, which Mono can't load (see README).
 using System;

@@ -1,5 +1,5 @@
 /*
- * Stand-in for the user32.dll and shell32.dll calls of the VB converter (003 FuncDLL.vb,
+ * Stand-in for the user32.dll and shell32.dll calls of the VB converter (VideoConverter FuncDLL.vb,
  * FuncDLL.vbs.vb, AutoUpdate.vb), which Mono on Linux does not have. Built by App.vbproj into
  * libuser32.so beside App.exe and mapped there by App.exe.config (dllmap for user32.dll,
  * User32.dll and shell32.dll).

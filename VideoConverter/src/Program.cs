@@ -1,5 +1,5 @@
 /*
- * Start of the WPF program (001's launcher hands on to Main): the settings are loaded first, since
+ * Start of the WPF program (VideoConverterLauncher hands on to Main): the settings are loaded first, since
  * the view models read ValueBase (output folder, trial uses, language) as they are made, then the
  * interface language, then the main window is shown (Program.MainWindow.cs).
  */
