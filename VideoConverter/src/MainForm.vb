@@ -108,7 +108,7 @@ Partial Public Class MainForm
                 ' added in the same order as the files.
                 If res = 0 Then
                     If Me.InvokeRequired Then
-                        Dim addAction As Action = Sub() AnonymousMethod1(tempfolder, pMediaInfo, fileName)
+                        Dim addAction As Action = Sub() AddProbedItem(tempfolder, pMediaInfo, fileName)
                         Me.Invoke(addAction)
                     Else
                         TutorialImg.Visible = False
@@ -116,7 +116,7 @@ Partial Public Class MainForm
                     End If
                 Else
                     If Me.InvokeRequired Then
-                        Dim failAction As Action = Sub() AnonymousMethod2(file)
+                        Dim failAction As Action = Sub() ShowAddFailed(file)
                         Me.Invoke(failAction)
                     Else
                         ShowMessage.MsgBox.Show("Information", "File add fail:" & vbCrLf & file, ShowMessage.PicType.[error], MessageBoxButtons.OK, False)
@@ -131,13 +131,13 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Function AnonymousMethod1(ByVal tempfolder As String, ByVal pMediaInfo As IntPtr, ByVal NewFileName As String) As Object
+    Private Function AddProbedItem(ByVal tempfolder As String, ByVal pMediaInfo As IntPtr, ByVal NewFileName As String) As Object
         TutorialImg.Visible = False
         playListView.AddItem(AppInfo.SysSetInfo.SysUserSetInfo.VideTypeId, NewFileName, pMediaInfo, tempfolder)
         Return Nothing
     End Function
 
-    Private Function AnonymousMethod2(ByVal fileName As String) As Object
+    Private Function ShowAddFailed(ByVal fileName As String) As Object
         ShowMessage.MsgBox.Show("Information", "File add fail:" & vbCrLf & fileName, ShowMessage.PicType.[error], MessageBoxButtons.OK, False)
         Return Nothing
     End Function
@@ -593,7 +593,7 @@ Partial Public Class MainForm
 
         ' Profile icons, groups and profiles are loaded off the UI thread. The box items are then
         ' filled back on the UI thread through BeginInvoke.
-        Dim t = New Thread(AddressOf AnonymousMethod3)
+        Dim t = New Thread(AddressOf LoadProfiles)
         t.Start()
         OpenVideoDialog.FileName = ""
         ' IsContains matches dropped files against this Filter text, so the filter must be set
@@ -607,7 +607,7 @@ Partial Public Class MainForm
         splitToolStripMenuItem.Visible = False
     End Sub
 
-    Private Function AnonymousMethod3() As Object
+    Private Function LoadProfiles() As Object
         Try
             AddHandler ConverterManager.ConvertProFile.SelectedItemChanged, AddressOf ConvertProFile_SelectedItemChanged
             AddHandler ConverterManager.ConvertProFile.CustomizeButtonClick, AddressOf ConvertProFile_CustomizeButtonClick
@@ -616,14 +616,14 @@ Partial Public Class MainForm
             ConverterManager.ConvertProFile.InitInfo(Application.StartupPath + "\profile")
             ' The UI follow-up is queued only after all three loads succeed. Any exception shows
             ' the missing-configuration message instead.
-            Me.BeginInvoke(DirectCast(AddressOf AnonymousMethod4, System.Func(Of Object)))
+            Me.BeginInvoke(DirectCast(AddressOf FillProfileBox, System.Func(Of Object)))
         Catch e As Exception
             System.Windows.Forms.MessageBox.Show("Configuration file might be missing, please re-download the lateset installer file.", "Information")
         End Try
         Return Nothing
     End Function
 
-    Private Function AnonymousMethod4() As Object
+    Private Function FillProfileBox() As Object
         ConverterManager.ConvertProFile.SetProfileBoxItems()
         If AppInfo.SysSetInfo.SysUserSetInfo.RecentList IsNot Nothing AndAlso AppInfo.SysSetInfo.SysUserSetInfo.RecentList.Count > 0 Then
             ConverterManager.ConvertProFile.SetRecentItems(AppInfo.SysSetInfo.SysUserSetInfo.RecentList.ToArray())
@@ -978,7 +978,7 @@ Partial Public Class MainForm
         ' starting the load throws, because the exception is caught above.
         isAdding = True
         Try
-            Dim t As New Thread(Sub() AnonymousMethod5(files))
+            Dim t As New Thread(Sub() AddFilesInBackground(files))
             t.Start()
 
             _frm = New FrmProcess
@@ -992,7 +992,7 @@ Partial Public Class MainForm
         isAdding = False
     End Sub
 
-    Private Function AnonymousMethod5(ByVal files() As String) As Object
+    Private Function AddFilesInBackground(ByVal files() As String) As Object
         AddFiles(files)
         Return Nothing
     End Function
