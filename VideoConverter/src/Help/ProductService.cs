@@ -210,12 +210,20 @@ namespace VideoConverter.Help
                 _companyInformationDictionary.Add("th-TH", new TitleModel("นักพัฒนา", "เว็บไซต์อย่างเป็นทางการของผลิตภัณฑ์", "ตู้จดหมาย", "โทรศัพท์", "นโยบายความเป็นส่วนตัว", "ข้อตกลงการใช้", "ผลิตภัณฑ์ของเรา"));
               }
             }));
+            RaiseCaptionsChanged();
+        }
+
+        /// <summary>The About page's captions and links, read from the language's entry.</summary>
+        private void RaiseCaptionsChanged()
+        {
             OnPropertyChanged("Developer");
             OnPropertyChanged("WebSite");
             OnPropertyChanged("Email");
             OnPropertyChanged("Phone");
             OnPropertyChanged("PrivacyPolicy");
+            OnPropertyChanged("PrivacyPolicy_Value");
             OnPropertyChanged("UserAgreement");
+            OnPropertyChanged("UserAgreement_Value");
             OnPropertyChanged("OurProducts");
         }
 
@@ -284,15 +292,7 @@ namespace VideoConverter.Help
             // Captions and links always follow the change; products are re-localized only once at
             // least one is loaded. Products loaded later take their language from the setting at load time.
             _language = region;
-            OnPropertyChanged("Developer");
-            OnPropertyChanged("WebSite");
-            OnPropertyChanged("Email");
-            OnPropertyChanged("Phone");
-            OnPropertyChanged("PrivacyPolicy");
-            OnPropertyChanged("PrivacyPolicy_Value");
-            OnPropertyChanged("UserAgreement");
-            OnPropertyChanged("UserAgreement_Value");
-            OnPropertyChanged("OurProducts");
+            RaiseCaptionsChanged();
             if (ProductsObservableCollection.Count > 0)
             {
                 // Products are updated in place, not replaced. Their DisplayName and Description
