@@ -292,7 +292,7 @@ namespace VideoConverter.ViewModel
                     var file = MediaFiles.FirstOrDefault(x => x.FileGuid == model.FileGuid);
                     if (file != null)
                     {
-                        CompressFileInfo CompressFileInfo = new CompressFileInfo()
+                        Func<CompressFileInfo> probed = () => new CompressFileInfo()
                         {
                             FrameRate = info.FrameRate,
                             SamplingRate = info.SamplingRate,
@@ -309,14 +309,8 @@ namespace VideoConverter.ViewModel
                         file.AudioEncode = info.AudioEncode;
                         // Input and output info start from the probed values, so an untouched row
                         // compresses with its own resolution, frame rate and sample rate.
-                        file.CompressFileInputInfo = CompressFileInfo;
-                        file.CompressFileOutInfo = new CompressFileInfo()
-                        {
-                            FrameRate = info.FrameRate,
-                            SamplingRate = info.SamplingRate,
-                            Resolution = info.Resolution,
-                            Foramt = file.FileFormat,
-                        };
+                        file.CompressFileInputInfo = probed();
+                        file.CompressFileOutInfo = probed();
                         file.LoadFileState=Enums.LoadFileState.LoadingSuccess;
                     }
                 }
