@@ -1150,8 +1150,7 @@ namespace VideoConverter.ViewModel
                     }
                     else
                     {
-                        IEnumerable<MediaFileModel> completed = MediaFiles.ToList().Where(x => x.ConvertState == ConvertState.ConvertCompleted).ToList();
-                        var First = completed.FirstOrDefault();
+                        var First = completeds.FirstOrDefault();
                         FinishTip(First?.TransFileExportPath ?? TargetOutPath);
                     }
                 }
