@@ -837,6 +837,12 @@ namespace VideoConverter.ViewModel
                                         // 1280x720 and padded to 1281x721 at 0,0.
                                         filter_complex += $"scale=w={cropWidth}:h={cropHeight},pad={cropWidth + 1.0}:{cropHeight + 1.0}:0:0:0x000000,";
                                     }
+                                    else
+                                    {
+                                        // An uncropped first row is padded at 0,0 like the others,
+                                        // so all concat inputs have one size.
+                                        filter_complex += $"pad={videoMax.Item1 + 1}:{videoMax.Item2 + 1}:0:0:0x000000,";
+                                    }
                                 }
                             }
 
@@ -988,7 +994,11 @@ namespace VideoConverter.ViewModel
             catch (Exception)
             {
 				// Exceptions from building the command, from the trial dialogs or from FFmpegUtil
-				// all end here.
+				// all end here; rows the run had marked Converting end failed, so a new run can start.
+				if (MediaFiles.ToList().Any(x => x.ConvertState == ConvertState.Converting))
+				{
+					ConvertFail();
+				}
 				ToastHelper.ShowMessage(LanguageHelper.GetValue("MergeFailure"));
 			}
             finally
