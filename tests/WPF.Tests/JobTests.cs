@@ -191,10 +191,21 @@ namespace WPF.Tests
             Assert.InRange(Duration(Probe(goodRow.TransFileExportPath)), 1.9, 2.1);
         }
 
+        /// <summary>
+        /// The extract screen's list (BaseConverViewModel.AddFile) loads the files after one that
+        /// ffprobe can't read; the loaded video's sound is extracted.
+        /// </summary>
         [Fact]
-        public void AudioExtract_TakesTheSoundOfAVideo()
+        public async Task AudioExtract_TakesTheSoundOfAVideo()
         {
-            MediaFileModel model = Loaded(Video(3), "mp3");
+            string video = Video(3), junk = Path.Combine(Root, "in", "junk.mp4");
+            File.WriteAllText(junk, "no video");
+            var list = new VideoExtractViewModel();
+            list.AddFile(new[] { junk, video });
+            for (int wait = 0; wait < 300 && list.MediaFiles.Last().LoadFileState != LoadFileState.LoadingSuccess; wait++)
+                await Task.Delay(100);
+            MediaFileModel model = list.MediaFiles.Last();
+            Assert.Equal(LoadFileState.LoadingSuccess, model.LoadFileState);
             model.TransFileExportPath = Path.Combine(Out, "extract.mp3");
 
             Assert.Equal(ConvertState.ConvertCompleted, ConvertAudio(model, ConvertType.AudioToExtract));
@@ -321,9 +332,10 @@ namespace WPF.Tests
         }
 
         /// <summary>The merge command as the merge screen runs it, with the picker's 360P MP4 (SetAllOutFormat), to its end.</summary>
-        private static async Task Merge(VideoMergeViewModel viewModel)
+        private static async Task Merge(VideoMergeViewModel viewModel, bool pickSize = true)
         {
-            viewModel.OutMediaFormat = Picked(MediaType.Video, FormatCategory.Video, "MP4", "360P");
+            if (pickSize)
+                viewModel.OutMediaFormat = Picked(MediaType.Video, FormatCategory.Video, "MP4", "360P");
             await Task.Run(() => viewModel.AllStartVideoMergeCommand.Execute(null));
             for (int wait = 0; wait < 600 && !viewModel.IsCanMerge; wait++)
                 await Task.Delay(100);
@@ -373,6 +385,34 @@ namespace WPF.Tests
             var probe = Probe(outPath);
             Assert.InRange(Duration(probe), 2.8, 3.3);
             Assert.InRange(double.Parse((string)Stream(probe, "audio")["duration"], System.Globalization.CultureInfo.InvariantCulture), 2.8, 3.3);
+        }
+
+        /// <summary>
+        /// With no size picked, the rows are fitted into the first row's frame, here an odd-sized
+        /// one; a row whose probe failed fails the run, and the next run starts.
+        /// </summary>
+        [Fact]
+        public async Task VideoMerge_WithNoSizePicked_TakesTheFirstRowsFrame_ARowThatDidNotLoadFailsTheRun()
+        {
+            string oddSized = Input("odd-sized.mp4", "-f lavfi -i testsrc=d=1:s=321x241:r=25 -f lavfi -i sine=d=1 -c:v mpeg4 -c:a aac");
+            FirstStart();
+            var viewModel = new VideoMergeViewModel { TargetOutFileName = "no-size" };
+            foreach (string path in new[] { oddSized, Video(2) })
+                viewModel.MediaFiles.Add(await MergeRow(path));
+            string outPath = FileFomatHelper.DuplicateNameVerify(Path.Combine(Out, "no-size"), ".mp4");
+            await Merge(viewModel, pickSize: false);
+            Assert.InRange(Duration(Probe(outPath)), 2.8, 3.3);
+
+            // as VideoMergeViewModel.AddFile leaves a file that ffprobe can't read
+            var unread = new MediaFileModel { FilePath = Path.Combine(Root, "in", "junk.mp4"), FileName = "junk.mp4", MediaFormatItem = new MediaFormatItem { Foramt = "mp4" }, IsChecked = true };
+            viewModel.MediaFiles.Add(unread);
+            await Merge(viewModel, pickSize: false);
+            Assert.All(viewModel.MediaFiles, row => Assert.Equal(ConvertState.ConvertFail, row.ConvertState));
+
+            viewModel.MediaFiles.Remove(unread);
+            outPath = FileFomatHelper.DuplicateNameVerify(Path.Combine(Out, "no-size"), ".mp4");
+            await Merge(viewModel, pickSize: false);
+            Assert.True(File.Exists(outPath));
         }
 
         [Fact]

@@ -37,8 +37,27 @@ namespace System.Windows
 
 namespace System.Windows.Media.Imaging
 {
-    public class BitmapImage
+    public enum BitmapCacheOption
     {
+        Default,
+        OnLoad,
+    }
+
+    public class BitmapImage : Freezable
+    {
+        public BitmapCacheOption CacheOption { get; set; }
+
+        public IO.Stream StreamSource { get; set; }
+
+        public void BeginInit()
+        {
+        }
+
+        public void EndInit()
+        {
+        }
+
+        protected override Freezable CreateInstanceCore() => new BitmapImage();
     }
 }
 

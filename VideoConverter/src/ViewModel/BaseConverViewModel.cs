@@ -255,7 +255,7 @@ namespace VideoConverter.ViewModel
                     // FileGuid lookup and null check that follow.
                     FFmpeg.Util.VideoInfo videoInfo = await FFmpeg.Util.FFmpegUtil.GetVideoInfo(item);
                     MediaFileModel file = MediaFiles.FirstOrDefault(x => x.FileGuid == model.FileGuid);
-                    if (file != null)
+                    if (videoInfo != null && file != null)
                     {
                         if (ConvertType == ConvertType.AudioToExtract || ConvertType == ConvertType.VideoToGif)
                         {
@@ -634,10 +634,11 @@ namespace VideoConverter.ViewModel
                     if (ConvertType == ConvertType.AudioToExtract || ConvertType == ConvertType.VideoToGif)
                     {
                         // Probes the video; the FileGuid lookup after it covers a row removed
-                        // during the await.
+                        // during the await, and a failed probe leaves the row unfilled, as the
+                        // audio branch does, so the next file still loads.
                         FFmpeg.Util.VideoInfo videoInfo = await FFmpeg.Util.FFmpegUtil.GetVideoSubInfo(item);
                         MediaFileModel file = MediaFiles.FirstOrDefault(x => x.FileGuid == model.FileGuid);
-                        if (file != null)
+                        if (videoInfo != null && file != null)
                         {
                             if (ConvertType == ConvertType.AudioToExtract || ConvertType == ConvertType.VideoToGif)
                             {
