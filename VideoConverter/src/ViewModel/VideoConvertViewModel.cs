@@ -453,7 +453,8 @@ namespace VideoConverter.ViewModel
                 }
 
                 // The same MediaFormatItem instance is attached, not a copy. Later changes to it,
-                // including the fallback below, show on every file holding it.
+                // including the fallback below, show on every file holding it; SetAllOutFormat
+                // hands each file its own.
                 model.MediaFormatItem = outFormat;
                 // If the format is in neither the audio list nor the media list (compared
                 // lower-case), the file keeps its source format, for example "MOV". VideoConvert
@@ -532,10 +533,9 @@ namespace VideoConverter.ViewModel
                 {
                     foreach (var mediaFile in MediaFiles)
                     {
-                        // Every file receives the same outFormat object. With original quality,
-                        // the last file processed sets the BitRate and SoundQuality that all of
-                        // them then share.
-                        SetMediaFormatItem(mediaFile, outFormat);
+                        // Every file receives its own copy of outFormat, so with original quality
+                        // each keeps its own BitRate and SoundQuality.
+                        SetMediaFormatItem(mediaFile, new MediaFormatItem { Foramt = outFormat.Foramt, ForamtIcon = outFormat.ForamtIcon, FormatDetailInfos = outFormat.FormatDetailInfos, SoundQuality = outFormat.SoundQuality, IsOriginalQuality = outFormat.IsOriginalQuality });
                     }
 
                     OutMediaFormat = outFormat;
