@@ -471,7 +471,7 @@ namespace VideoConverter.ViewModel
             WindowTitle = LanguageHelper.GetValue("VideoClipFormatFactory");
             TabVideo = LanguageHelper.GetValue("VideoClipConversion");
             TabAudio = LanguageHelper.GetValue("AudioClipConversion");
-            if (AccountConfig.PackageChannel == PublishPlatform.Torlavex)
+            if (AccountConfig.PackageChannel == PublishPlatform.PowerFruit)
             {
                 WindowTitle = LanguageHelper.GetValue("PowerFruitVideoClipFormatFactory");
             }
