@@ -247,7 +247,7 @@ namespace VideoConverter.Help
                     currentTransArgram = transArgram + " -f " + mediaFileModel.MediaFormatItem.Foramt.ToLower() + " ";
                 }
                 // BitRate holds a number of kilobits, so "128" becomes "-b:a 128k ".
-                if (!string.IsNullOrEmpty(mediaFileModel.MediaFormatItem.BitRate) || "原始音质".Equals(mediaFileModel.MediaFormatItem.BitRate))
+                if (!string.IsNullOrEmpty(mediaFileModel.MediaFormatItem.BitRate) && !"原始音质".Equals(mediaFileModel.MediaFormatItem.BitRate))
                 {
                     if (mediaFileModel.MediaFormatItem.Foramt.ToLower().Equals("amr"))
                     {
