@@ -117,7 +117,7 @@ L0:    End Sub
 
     Private Sub checkVersion()
         Dim v As String = Application.ProductVersion
-        Dim link As String = "http://updates.example/media/videoconverter/version.txt"
+        Dim link As String = "https://updates.example/media/videoconverter/version.txt"
 
         Try
             Dim request As Net.WebRequest = Net.WebRequest.Create(link)
@@ -132,7 +132,7 @@ L0:    End Sub
             End Using
             If Not content.Contains(v) Then
                 If MessageBox.Show("Une nouvelle version est disponible, voulez-vous le télécharger?", "Nouvelle version", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-                    WebBrowser1.Navigate("http://updates.example/media/videoconverter/setup-videoConverter-" & content & ".exe")
+                    WebBrowser1.Navigate("https://updates.example/media/videoconverter/setup-videoConverter-" & Uri.EscapeDataString(content.Trim()) & ".exe")
                     MessageBox.Show("Maintenant fermer le programme et effectue la mise à jour")
                 End If
             End If
