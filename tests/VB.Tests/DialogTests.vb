@@ -176,6 +176,7 @@ Public Class DialogTests
         Ffmpeg("-f lavfi -i color=c=blue:s=64x64 -frames:v 1 """ & logo & """")
         Dim edit As VideoEditForm = Nothing
         Dim answered As Boolean = False
+        Dim thumbnailsStopping As Threading.Tasks.Task = Nothing
         _s.Run({_s.Drop(2, Media.Video("wm320.mp4", 3), Media.Video("wm160.mp4", 3, "160x120")),
                 Opening("EditBtn"),
                 OnDialog(Of VideoEditForm)(
@@ -192,6 +193,16 @@ Public Class DialogTests
                     ' button, pressed again until the dialog has closed.
                     Dim dialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Assembly Is GetType(Form).Assembly AndAlso AllControls(f).OfType(Of Button)().Any(Function(b) b.Text = "Open"))
                     If dialog Is Nothing Then Return answered
+                    ' It draws the pictures of each folder it lists on a thread that waits for this
+                    ' one under a lock that Open takes here: that drawing is stopped from another
+                    ' thread first.
+                    Dim view As Control = AllControls(dialog).First(Function(c) c.GetType().Name = "MWFFileView")
+                    Dim thumbnails As Object = view.GetType().GetField("thumbCreator", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(view)
+                    If thumbnails Is Nothing Then Return False
+                    If thumbnailsStopping Is Nothing OrElse thumbnailsStopping.AsyncState IsNot thumbnails Then
+                        thumbnailsStopping = Threading.Tasks.Task.Factory.StartNew(Sub(creator) creator.GetType().GetMethod("Stop").Invoke(creator, Nothing), thumbnails)
+                    End If
+                    If Not thumbnailsStopping.IsCompleted Then Return False
                     AllControls(dialog).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = logo
                     AllControls(dialog).OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
                     answered = True
