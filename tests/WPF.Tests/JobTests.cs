@@ -331,7 +331,7 @@ namespace WPF.Tests
             };
         }
 
-        /// <summary>The merge command as the merge screen runs it, with the picker's 360P MP4 (SetAllOutFormat), to its end.</summary>
+        /// <summary>The merge command as the merge screen runs it, with the picker's 360P MP4 (SetAllOutFormat) or, with pickSize false, the screen's own MP4 default, to its end.</summary>
         private static async Task Merge(VideoMergeViewModel viewModel, bool pickSize = true)
         {
             if (pickSize)
